@@ -1012,12 +1012,12 @@ Partial Class OBJAccordion
         Try
             ' Keys ending in p, a and h hold the passive, active and hover colours. One Try
             ' covers all keys, so an error on one skips the keys after it.
-            If (jsonDataContent.Contains("BackgroundColor1p")) Then m_accSettings(1) = jsonDataContent("BackgroundColor1p")
-            If (jsonDataContent.Contains("BackgroundColor2p")) Then m_accSettings(2) = jsonDataContent("BackgroundColor2p")
-            If (jsonDataContent.Contains("BackgroundColor1a")) Then m_accSettings(3) = jsonDataContent("BackgroundColor1a")
-            If (jsonDataContent.Contains("BackgroundColor2a")) Then m_accSettings(4) = jsonDataContent("BackgroundColor2a")
-            If (jsonDataContent.Contains("BackgroundColor1h")) Then m_accSettings(5) = jsonDataContent("BackgroundColor1h")
-            If (jsonDataContent.Contains("BackgroundColor2h")) Then m_accSettings(6) = jsonDataContent("BackgroundColor2h")
+            If (jsonDataContent.ContainsKey("BackgroundColor1p")) Then m_accSettings(1) = jsonDataContent("BackgroundColor1p")
+            If (jsonDataContent.ContainsKey("BackgroundColor2p")) Then m_accSettings(2) = jsonDataContent("BackgroundColor2p")
+            If (jsonDataContent.ContainsKey("BackgroundColor1a")) Then m_accSettings(3) = jsonDataContent("BackgroundColor1a")
+            If (jsonDataContent.ContainsKey("BackgroundColor2a")) Then m_accSettings(4) = jsonDataContent("BackgroundColor2a")
+            If (jsonDataContent.ContainsKey("BackgroundColor1h")) Then m_accSettings(5) = jsonDataContent("BackgroundColor1h")
+            If (jsonDataContent.ContainsKey("BackgroundColor2h")) Then m_accSettings(6) = jsonDataContent("BackgroundColor2h")
 
         Catch
         End Try

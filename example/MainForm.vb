@@ -1,0 +1,108 @@
+' The start: a short editor window doing the host's part. It loads the plug-in into the host
+' stand-in (stubs/), shows the page view, the selected object's settings panel, tabs and property
+' grid.
+Public Class MainForm
+    Inherits Form
+
+    Private m_kernel As New CLMKernel()
+    Private ReadOnly m_view As New PageView With {.Dock = DockStyle.Fill, .BackColor = Color.White}
+    Private ReadOnly m_tabs As New TabControl With {.Dock = DockStyle.Fill}
+    Private ReadOnly m_settings As New TabPage("Settings") With {.AutoScroll = True}
+    Private ReadOnly m_options As New LMWebCreatorKernelRes11.LMTabGeneral With {.Dock = DockStyle.Fill}
+    Private ReadOnly m_position As New LMWebCreatorKernelRes11.LMTabGeneral With {.Dock = DockStyle.Fill}
+    Private ReadOnly m_grid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 170}
+    Private ReadOnly m_thumb As New PictureBox With {.Size = New Size(48, 48)}
+    Private ReadOnly m_info As New Label With {.AutoSize = True, .Left = 56, .Top = 16}
+
+    Public Shared Sub Main(args() As String)
+        Application.EnableVisualStyles()
+        Application.Run(New MainForm())
+    End Sub
+
+    Public Sub New()
+        Text = "Page editor (example host)"
+        Size = New Size(1180, 760)
+        Dim menu As New MenuStrip()
+        Dim file As New ToolStripMenuItem("&File")
+        file.DropDownItems.Add("&New page", Nothing, Sub() NewPage())
+        file.DropDownItems.Add("E&xit", Nothing, Sub() Close())
+        Dim edit As New ToolStripMenuItem("&Edit")
+        edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() InsertAccordion())
+        menu.Items.AddRange({file, edit})
+
+        Dim optionsPage As New TabPage("Options")
+        optionsPage.Controls.Add(m_options)
+        Dim positionPage As New TabPage("Position")
+        positionPage.Controls.Add(m_position)
+        m_tabs.TabPages.AddRange({m_settings, optionsPage, positionPage})
+        Dim header As New Panel With {.Dock = DockStyle.Top, .Height = 52}
+        header.Controls.AddRange({m_thumb, m_info})
+        Dim right As New Panel With {.Dock = DockStyle.Right, .Width = 520}
+        right.Controls.AddRange({m_tabs, m_grid, header})
+        Controls.AddRange({m_view, right, menu})
+        MainMenuStrip = menu
+        AddHandler m_view.MouseDown, Sub(s, e) SelectObject(m_kernel.ObjectAt(e.X, e.Y))
+        AddHandler m_view.Paint, AddressOf PaintPage
+        SetKernel(m_kernel)
+        InsertAccordion()
+    End Sub
+
+    Private Sub SetKernel(k As CLMKernel)
+        RemoveHandler m_kernel.Changed, AddressOf m_view.Invalidate
+        m_kernel = k
+        AddHandler m_kernel.Changed, AddressOf m_view.Invalidate
+        m_view.Invalidate()
+    End Sub
+
+    Private Sub NewPage()
+        SetKernel(New CLMKernel())
+        SelectObject(Nothing)
+    End Sub
+
+    ''' <summary>The host's insert: the object through the plug-in loading, then its three sections.</summary>
+    Private Sub InsertAccordion()
+        Dim o As CLMObject = m_kernel.InsertObject("IxviRo")
+        CType(o.Manage, IxviRo.OBJAccordion).AddNewTab()
+        SelectObject(o)
+    End Sub
+
+    ''' <summary>Shows the object's settings panel, tabs, property grid, thumbnail and info.</summary>
+    Private Sub SelectObject(o As CLMObject)
+        m_kernel.UnSelectAll()
+        m_settings.Controls.Clear()
+        m_grid.SelectedObject = Nothing
+        m_info.Text = ""
+        m_thumb.Image = Nothing
+        If o IsNot Nothing Then
+            m_kernel.SelectObjectByName(o.objectname)
+            o.Manage.SetTabOptions(m_options)
+            o.Manage.SetTabPosition(m_position)
+            m_grid.SelectedObject = o.Manage.GetPropertyClass()
+            Dim bmp As New Bitmap(m_thumb.Width, m_thumb.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                o.Manage.DrawThumbnail(g, bmp.Width, bmp.Height)
+            End Using
+            m_thumb.Image = bmp
+            m_info.Text = o.Manage.GetPresetName() & " " & o.objectname & " " & o.Manage.GetInfo()
+        End If
+        m_view.Invalidate()
+    End Sub
+
+    Private Sub PaintPage(sender As Object, e As PaintEventArgs)
+        m_kernel.DrawPage(e.Graphics)
+        Dim s As CLMObject = m_kernel.Selected
+        If s IsNot Nothing Then
+            Using p As New Pen(Color.Blue) With {.DashStyle = Drawing2D.DashStyle.Dash}
+                e.Graphics.DrawRectangle(p, s.x - 2, s.y - 2, s.w + 3, s.h + 3)
+            End Using
+        End If
+    End Sub
+
+    ''' <summary>A page view that paints without flicker.</summary>
+    Private Class PageView
+        Inherits Panel
+        Public Sub New()
+            DoubleBuffered = True
+        End Sub
+    End Class
+End Class

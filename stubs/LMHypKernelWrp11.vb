@@ -1,0 +1,272 @@
+' Stand-in for the host program (namespace LMHypKernelWrp11): the page's object tree and the
+' kernel calls the plug-in makes, plus the host's own part that the example needs (inserting and
+' drawing objects). It is not the host; undo and selection events do nothing here.
+Imports System.Reflection
+
+Namespace LMHypKernelWrp11
+
+    ''' <summary>One object of the page: its place relative to its parent, its children in order.</summary>
+    Public Class CLMObject
+        Public x As Integer, y As Integer, w As Integer, h As Integer
+        Public Lock As Boolean
+        Public IsInitialyVisible As Boolean = True
+        Public dllname As String
+        Public objectname As String
+        Public Parent As CLMObject
+        Public ReadOnly Children As New List(Of CLMObject)
+        Public Manage As KernelManageObject.CLMManageObject
+        Friend EditVisible As Boolean = True
+        Friend Kernel As CLMKernel
+
+        Public Sub GetKernel(ByRef k As CLMKernel)
+            k = Kernel
+        End Sub
+
+        ''' <summary>Moves the named object from where it stands to the end of this object's children.</summary>
+        Public Sub AddChild(name As String)
+            Dim o As CLMObject = Nothing
+            Kernel.GetObjectFromName(name, o)
+            Kernel.Siblings(o).Remove(o)
+            Children.Add(o)
+            o.Parent = Me
+        End Sub
+
+        Public Function ChildCount() As Integer
+            Return Children.Count
+        End Function
+
+        Public Sub GetChildsName(ByRef names() As String)
+            names = Children.Select(Function(c) c.objectname).ToArray()
+        End Sub
+
+        Public Sub SetXYWH(nx As Integer, ny As Integer, nw As Integer, nh As Integer, b As Boolean)
+            x = nx : y = ny : w = nw : h = nh
+        End Sub
+
+        Public Function IsEditVisible() As Boolean
+            Return EditVisible
+        End Function
+    End Class
+
+    Public Class CLMKernel
+        Public Const HostVersion As String = "10.2.0.0"
+        ''' <summary>The page's top-level objects, in order.</summary>
+        Public ReadOnly Objects As New List(Of CLMObject)
+        Public ReadOnly UndoSteps As New List(Of String)
+        Public Selected As CLMObject
+        Public ActiveParent As String
+        ''' <summary>The page file; its folder is the site folder.</summary>
+        Public PagePath As String
+        Public Shared ReadOnly Palette As New Dictionary(Of String, Color) From {
+            {"GlobalColor1", Color.FromArgb(58, 110, 165)}, {"GlobalColor2", Color.FromArgb(165, 200, 235)},
+            {"GlobalSelect", Color.FromArgb(240, 168, 48)}, {"GlobalRollover", Color.FromArgb(245, 210, 140)},
+            {"Color1", Color.Black}, {"Color2", Color.White}, {"Color3", Color.FromArgb(192, 57, 43)},
+            {"Color4", Color.FromArgb(39, 174, 96)}, {"Color5", Color.FromArgb(41, 128, 185)},
+            {"Color6", Color.FromArgb(142, 68, 173)}, {"Color7", Color.FromArgb(127, 140, 141)},
+            {"Color8", Color.FromArgb(241, 196, 15)}}
+        Private ReadOnly m_byName As New Dictionary(Of String, CLMObject)(StringComparer.OrdinalIgnoreCase)
+        Private m_pageVersion As Double = VersionStringToDouble(HostVersion)
+        Private m_htmlName As String = ""
+
+        ''' <summary>Raised on the change calls, so that a view can repaint.</summary>
+        Public Event Changed()
+
+        Public Sub GetObjectFromName(name As String, ByRef obj As CLMObject)
+            obj = Nothing
+            If name IsNot Nothing Then m_byName.TryGetValue(name, obj)
+        End Sub
+
+        Friend Function Siblings(o As CLMObject) As List(Of CLMObject)
+            Return If(o.Parent Is Nothing, Objects, o.Parent.Children)
+        End Function
+
+        ''' <summary>Makes an object of that kind at the page's top level and answers its new name.</summary>
+        Public Function AddObjectNoDlgDim0(dllname As String) As String
+            Dim i As Integer = 1
+            While m_byName.ContainsKey(dllname & i)
+                i += 1
+            End While
+            Return CreateObject(dllname, dllname & i, Nothing).objectname
+        End Function
+
+        Private Function CreateObject(dllname As String, name As String, parent As CLMObject) As CLMObject
+            Dim o As New CLMObject With {.dllname = dllname, .objectname = name, .Kernel = Me, .Parent = parent}
+            m_byName(name) = o
+            Siblings(o).Add(o)
+            Select Case dllname
+                Case "LMCanvas" : o.Manage = New LMCanvas.OBJCanvas()
+                Case "LMIFRAME" : o.Manage = New LMIFrame.OBJIFrame()
+                Case Else
+                    ' A plug-in: the manage class found in the assembly of that name.
+                    Dim t As Type = Assembly.Load(dllname).GetTypes().First(
+                        Function(c) c.IsSubclassOf(GetType(KernelManageObject.CLMManageObject)))
+                    o.Manage = CType(Activator.CreateInstance(t), KernelManageObject.CLMManageObject)
+            End Select
+            o.Manage.Init(o)
+            Return o
+        End Function
+
+        ''' <summary>The host's insert: a new object of that kind, sized by GetDefaultWH.</summary>
+        Public Function InsertObject(dllname As String) As CLMObject
+            Dim o As CLMObject = Nothing
+            GetObjectFromName(AddObjectNoDlgDim0(dllname), o)
+            Dim l, t, w, h As Integer
+            o.Manage.GetDefaultWH(w, h)
+            GetDefaultPosition(l, t, w, h)
+            o.SetXYWH(l, t, w, h, True)
+            Return o
+        End Function
+
+        Public Sub FindColorInPalette(name As String, ByRef a As Double, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer, ByRef alpha As Integer, index As Integer)
+            Dim c As Color = ColorOf(name)
+            a = c.A / 255.0 : r = c.R : g = c.G : b = c.B : alpha = c.A
+        End Sub
+
+        ''' <summary>A palette name or "#RRGGBB".</summary>
+        Public Shared Function ColorOf(name As String) As Color
+            Dim c As Color
+            If Palette.TryGetValue(name, c) Then Return c
+            Return ColorTranslator.FromHtml(name)
+        End Function
+
+        Public Sub RaiseEventObjectMoved(n As Integer)
+            RaiseEvent Changed()
+        End Sub
+
+        Public Sub ReflectSizeChange(name As String)
+            RaiseEvent Changed()
+        End Sub
+
+        Public Sub ReflectPropertyChange(name As String)
+            RaiseEvent Changed()
+        End Sub
+
+        Public Sub PlaceFloatingBoxs()
+        End Sub
+
+        Public Sub PushUndoModifyObject(obj As CLMObject, b As Boolean)
+            UndoSteps.Add(obj.objectname)
+        End Sub
+
+        Public Sub UndoPropertyMarkBegin(b As Boolean)
+        End Sub
+
+        Public Sub UndoPropertyMarkEnd(b As Boolean)
+        End Sub
+
+        Public Sub UndoStop()
+        End Sub
+
+        Public Sub UndoStart()
+        End Sub
+
+        Public Sub SelectObjectByName(name As String)
+            GetObjectFromName(name, Selected)
+        End Sub
+
+        Public Sub UnSelectAll()
+            Selected = Nothing
+        End Sub
+
+        Public Sub DeleteSelectObjets()
+            If Selected IsNot Nothing Then Delete(Selected)
+            Selected = Nothing
+        End Sub
+
+        Private Sub Delete(o As CLMObject)
+            For Each c In o.Children.ToArray()
+                Delete(c)
+            Next
+            o.Manage.Destroy()
+            Siblings(o).Remove(o)
+            m_byName.Remove(o.objectname)
+        End Sub
+
+        Public Sub SetEditVisibleStateToObject(name As String, state As Integer)
+            Dim o As CLMObject = Nothing
+            GetObjectFromName(name, o)
+            If o IsNot Nothing Then o.EditVisible = (state <> 0)
+        End Sub
+
+        Public Sub ZorderUP(name As String)
+            MoveAmongSiblings(name, -1)
+        End Sub
+
+        Public Sub ZorderDOWN(name As String)
+            MoveAmongSiblings(name, 1)
+        End Sub
+
+        Private Sub MoveAmongSiblings(name As String, delta As Integer)
+            Dim o As CLMObject = Nothing
+            GetObjectFromName(name, o)
+            Dim list As List(Of CLMObject) = Siblings(o)
+            Dim i As Integer = list.IndexOf(o) + delta
+            If i < 0 OrElse i >= list.Count Then Return
+            list.Remove(o)
+            list.Insert(i, o)
+        End Sub
+
+        Public Function SiteFolder() As String
+            Return If(PagePath Is Nothing, Directory.GetCurrentDirectory(), Path.GetDirectoryName(Path.GetFullPath(PagePath)))
+        End Function
+
+        ''' <summary>A ".\name.pag" path made absolute against the site folder.</summary>
+        Public Function FileToAbsolutePath(p As String) As String
+            Return Path.GetFullPath(Path.Combine(SiteFolder(), p.Replace("\", "/")))
+        End Function
+
+        ''' <summary>The path relative to the HTML page being exported, with "/".</summary>
+        Public Function FileToRelatifPathWeb(p As String) As String
+            Dim from As New Uri(Path.GetFullPath(m_htmlName))
+            Return Uri.UnescapeDataString(from.MakeRelativeUri(New Uri(Path.GetFullPath(p.Replace("\", "/")))).ToString())
+        End Function
+
+        Public Sub GetCurrentHTMLName(ByRef name As String)
+            name = m_htmlName
+        End Sub
+
+        Public Function GetCurPageVersion() As Double
+            Return m_pageVersion
+        End Function
+
+        ''' <summary>"10.2.0.0" gives 10002000000: each part weighs a thousand times the next.</summary>
+        Public Shared Function VersionStringToDouble(s As String) As Double
+            Dim v As Double = 0
+            Dim parts() As String = s.Split("."c)
+            For i As Integer = 0 To 3
+                v = v * 1000 + If(i < parts.Length, Double.Parse(parts(i), Globalization.CultureInfo.InvariantCulture), 0)
+            Next
+            Return v
+        End Function
+
+        Public Sub GetDefaultPosition(ByRef left As Integer, ByRef top As Integer, ByRef w As Integer, ByRef h As Integer)
+            left = 20
+            top = 20
+        End Sub
+
+        Public Sub GetAppliactionLanguage(ByRef lang As String)
+            lang = Globalization.CultureInfo.CurrentUICulture.Name
+            If Not lang.Contains("-") Then lang = "en-US"
+        End Sub
+
+        ''' <summary>Draws each edit-visible object at its place, children over their parent.</summary>
+        Public Sub DrawPage(g As Graphics)
+            For Each o In Objects.ToArray()
+                DrawTree(g, o, 0, 0)
+            Next
+        End Sub
+
+        Private Sub DrawTree(g As Graphics, o As CLMObject, ox As Integer, oy As Integer)
+            If Not o.EditVisible Then Return
+            o.Manage.Draw(g, ox + o.x, oy + o.y, o.w, o.h)
+            For Each c In o.Children.ToArray()
+                DrawTree(g, c, ox + o.x, oy + o.y)
+            Next
+        End Sub
+
+        ''' <summary>The topmost top-level object under the point, or Nothing.</summary>
+        Public Function ObjectAt(px As Integer, py As Integer) As CLMObject
+            Return Objects.LastOrDefault(Function(o) New Rectangle(o.x, o.y, o.w, o.h).Contains(px, py))
+        End Function
+    End Class
+End Namespace
