@@ -4,13 +4,13 @@
 Public Class MainForm
     Inherits Form
 
-    Private m_kernel As New CLMKernel()
+    Private ReadOnly m_kernel As New CLMKernel()
     Private ReadOnly m_view As New PageView With {.Dock = DockStyle.Fill, .BackColor = Color.White}
     Private ReadOnly m_tabs As New TabControl With {.Dock = DockStyle.Fill}
     Private ReadOnly m_settings As New TabPage("Settings") With {.AutoScroll = True}
     Private ReadOnly m_options As New LMWebCreatorKernelRes11.LMTabGeneral With {.Dock = DockStyle.Fill}
     Private ReadOnly m_position As New LMWebCreatorKernelRes11.LMTabGeneral With {.Dock = DockStyle.Fill}
-    Private ReadOnly m_grid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 170}
+    Private ReadOnly m_grid As New PropertyGrid With {.Dock = DockStyle.Bottom, .Height = 120}
     Private ReadOnly m_thumb As New PictureBox With {.Size = New Size(48, 48)}
     Private ReadOnly m_info As New Label With {.AutoSize = True, .Left = 56, .Top = 16}
 
@@ -21,7 +21,7 @@ Public Class MainForm
 
     Public Sub New()
         Text = "Page editor (example host)"
-        Size = New Size(1180, 760)
+        Size = New Size(1240, 790)
         Dim menu As New MenuStrip()
         Dim file As New ToolStripMenuItem("&File")
         file.DropDownItems.Add("&New page", Nothing, Sub() NewPage())
@@ -37,25 +37,18 @@ Public Class MainForm
         m_tabs.TabPages.AddRange({m_settings, optionsPage, positionPage})
         Dim header As New Panel With {.Dock = DockStyle.Top, .Height = 52}
         header.Controls.AddRange({m_thumb, m_info})
-        Dim right As New Panel With {.Dock = DockStyle.Right, .Width = 520}
+        Dim right As New Panel With {.Dock = DockStyle.Right, .Width = 545}
         right.Controls.AddRange({m_tabs, m_grid, header})
         Controls.AddRange({m_view, right, menu})
         MainMenuStrip = menu
         AddHandler m_view.MouseDown, Sub(s, e) SelectObject(m_kernel.ObjectAt(e.X, e.Y))
         AddHandler m_view.Paint, AddressOf PaintPage
-        SetKernel(m_kernel)
+        AddHandler m_kernel.Changed, AddressOf m_view.Invalidate
         InsertAccordion()
     End Sub
 
-    Private Sub SetKernel(k As CLMKernel)
-        RemoveHandler m_kernel.Changed, AddressOf m_view.Invalidate
-        m_kernel = k
-        AddHandler m_kernel.Changed, AddressOf m_view.Invalidate
-        m_view.Invalidate()
-    End Sub
-
     Private Sub NewPage()
-        SetKernel(New CLMKernel())
+        m_kernel.NewPage()
         SelectObject(Nothing)
     End Sub
 
@@ -77,6 +70,7 @@ Public Class MainForm
             m_kernel.SelectObjectByName(o.objectname)
             o.Manage.SetTabOptions(m_options)
             o.Manage.SetTabPosition(m_position)
+            o.Manage.ShowTabElement(m_settings)
             m_grid.SelectedObject = o.Manage.GetPropertyClass()
             Dim bmp As New Bitmap(m_thumb.Width, m_thumb.Height)
             Using g As Graphics = Graphics.FromImage(bmp)

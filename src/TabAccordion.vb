@@ -47,16 +47,12 @@ Public Class TabAccordion
     Dim s_fonts As New Collection
     Dim m_ResMan As New System.Resources.ResourceManager("IxviRo.strings", Me.GetType().Assembly)
 
-    <System.Runtime.InteropServices.DllImport("gdi32.dll")> Public Shared Function GetDeviceCaps(ByVal hDC As IntPtr, ByVal nIndex As Int32) As Int32
-    End Function
     ''' <summary>
     ''' GDI index for vertical pixels per logical inch. Point sizes convert to font heights at 72
     ''' points per inch.
     ''' </summary>
     Const LOGPIXELSY = 90
     Const FW_BOLD = 700
-    Public Declare Auto Function GetDC Lib "User32.dll" Alias "GetDC" (ByVal hwnd As IntPtr) As Int32
-    Public Declare Auto Function ReleaseDC Lib "User32.dll" Alias "ReleaseDC" (ByVal hwnd As IntPtr, ByVal hDC As IntPtr) As Int32
 
     Sub New(ByVal objmanage As OBJAccordion, ByVal obj As LMHypKernelWrp11.CLMObject)
         MyBase.New()

@@ -24,9 +24,6 @@ Public Class TabAccordions
     Private ResMan As New Resources.ResourceManager("IxviRo.strings", Me.GetType.Assembly)
     Private Const LOGPIXELSY As Integer = 90
     Private Const FW_BOLD As Integer = 700
-    Declare Function GetDeviceCaps Lib "gdi32.dll" (ByVal hDC As IntPtr, ByVal nIndex As Integer) As Integer
-    Declare Function GetDC Lib "User32.dll" (ByVal hwnd As IntPtr) As Integer
-    Declare Function ReleaseDC Lib "User32.dll" (ByVal hwnd As IntPtr, ByVal hDC As IntPtr) As Integer
 
     Public Sub New(ByVal objmanage As OBJAccordion, ByVal obj As CLMObject)
         MyBase.New()

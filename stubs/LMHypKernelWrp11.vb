@@ -68,6 +68,16 @@ Namespace LMHypKernelWrp11
         Private m_pageVersion As Double = VersionStringToDouble(HostVersion)
         Private m_htmlName As String = ""
 
+        ''' <summary>Empties the page: the host has one kernel, for the page that is open.</summary>
+        Public Sub NewPage()
+            For Each o In Objects.ToArray()
+                Delete(o)
+            Next
+            PagePath = Nothing
+            Selected = Nothing
+            m_pageVersion = VersionStringToDouble(HostVersion)
+        End Sub
+
         ''' <summary>Raised on the change calls, so that a view can repaint.</summary>
         Public Event Changed()
 
@@ -240,8 +250,9 @@ Namespace LMHypKernelWrp11
         End Function
 
         Public Sub GetDefaultPosition(ByRef left As Integer, ByRef top As Integer, ByRef w As Integer, ByRef h As Integer)
-            left = 20
-            top = 20
+            ' Each new top-level object a little further down and right.
+            left = 20 + 30 * (Objects.Count - 1)
+            top = 20 + 30 * (Objects.Count - 1)
         End Sub
 
         Public Sub GetAppliactionLanguage(ByRef lang As String)

@@ -1,10 +1,14 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>The host's part as the example joins it: a page with one inserted accordion.</summary>
 Friend Class Page
-    Public ReadOnly Kernel As New CLMKernel()
+    ''' <summary>One kernel, as in the host; each page starts empty unless told to add to the open one.</summary>
+    Public Shared ReadOnly Kernel As New CLMKernel()
     Public ReadOnly Obj As CLMObject
     Public ReadOnly Acc As OBJAccordion
 
-    Public Sub New()
+    Public Sub New(Optional samePage As Boolean = False)
+        If Not samePage Then Kernel.NewPage()
         Obj = Kernel.InsertObject("IxviRo")
         Acc = CType(Obj.Manage, OBJAccordion)
         Acc.AddNewTab()
@@ -31,3 +35,29 @@ Friend Class Page
         Return bmp
     End Function
 End Class
+
+''' <summary>What a user does on a panel: keys, focus, a colour picked from a list.</summary>
+Friend Module UserActions
+    Private Sub Raise(c As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {e})
+    End Sub
+
+    Public Sub PressKey(c As Control, key As Keys)
+        Raise(c, "OnKeyUp", New KeyEventArgs(key))
+    End Sub
+
+    Public Sub LeaveBox(c As Control)
+        Raise(c, "OnLostFocus", EventArgs.Empty)
+    End Sub
+
+    Public Sub Pick(combo As LMWebCreatorKernelRes11.UCLibColorCombo, colour As String)
+        combo.Controls.OfType(Of ComboBox)().First().SelectedItem = colour
+    End Sub
+
+    ''' <summary>The settings panel as the host shows it on its tab page.</summary>
+    Public Function ShowPanel(p As Page) As TabAccordion
+        Dim tab As New TabPage()
+        p.Acc.ShowTabElement(tab)
+        Return CType(tab.Controls(0), TabAccordion)
+    End Function
+End Module
