@@ -4,7 +4,7 @@
 Public Class MainForm
     Inherits Form
 
-    Private ReadOnly m_kernel As New CLMKernel()
+    Private ReadOnly m_kernel As CLMKernel
     Private ReadOnly m_view As New PageView With {.Dock = DockStyle.Fill, .BackColor = Color.White}
     Private ReadOnly m_tabs As New TabControl With {.Dock = DockStyle.Fill}
     Private ReadOnly m_settings As New TabPage("Settings") With {.AutoScroll = True}
@@ -14,20 +14,40 @@ Public Class MainForm
     Private ReadOnly m_thumb As New PictureBox With {.Size = New Size(48, 48)}
     Private ReadOnly m_info As New Label With {.AutoSize = True, .Left = 56, .Top = 16}
 
+    ''' <summary>Example.exe [page-file] [--save FILE] [--export FILE.html]: with --save or --export
+    ''' the page is written and the program ends without a window.</summary>
     Public Shared Sub Main(args() As String)
+        Dim kernel As New CLMKernel()
+        Dim pageFile As String = Nothing, saveTo As String = Nothing
+        For i As Integer = 0 To args.Length - 1
+            Select Case args(i)
+                Case "--save" : i += 1 : saveTo = args(i)
+                Case Else : pageFile = args(i)
+            End Select
+        Next
+        If pageFile Is Nothing Then InsertAccordion(kernel) Else kernel.OpenPage(pageFile)
+        If saveTo IsNot Nothing Then
+            ' The page is drawn once, as the window would show it before a save.
+            kernel.DrawPage(Graphics.FromImage(New Bitmap(1, 1)))
+            kernel.SavePage(saveTo)
+            Return
+        End If
         Application.EnableVisualStyles()
-        Application.Run(New MainForm())
+        Application.Run(New MainForm(kernel))
     End Sub
 
-    Public Sub New()
+    Public Sub New(kernel As CLMKernel)
+        m_kernel = kernel
         Text = "Page editor (example host)"
         Size = New Size(1240, 790)
         Dim menu As New MenuStrip()
         Dim file As New ToolStripMenuItem("&File")
         file.DropDownItems.Add("&New page", Nothing, Sub() NewPage())
+        file.DropDownItems.Add("&Open...", Nothing, Sub() OpenPage())
+        file.DropDownItems.Add("&Save...", Nothing, Sub() SavePage())
         file.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         Dim edit As New ToolStripMenuItem("&Edit")
-        edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() InsertAccordion())
+        edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() SelectObject(InsertAccordion(m_kernel)))
         menu.Items.AddRange({file, edit})
 
         Dim optionsPage As New TabPage("Options")
@@ -44,7 +64,7 @@ Public Class MainForm
         AddHandler m_view.MouseDown, Sub(s, e) SelectObject(m_kernel.ObjectAt(e.X, e.Y))
         AddHandler m_view.Paint, AddressOf PaintPage
         AddHandler m_kernel.Changed, AddressOf m_view.Invalidate
-        InsertAccordion()
+        SelectObject(m_kernel.Objects.FirstOrDefault())
     End Sub
 
     Private Sub NewPage()
@@ -52,12 +72,26 @@ Public Class MainForm
         SelectObject(Nothing)
     End Sub
 
-    ''' <summary>The host's insert: the object through the plug-in loading, then its three sections.</summary>
-    Private Sub InsertAccordion()
-        Dim o As CLMObject = m_kernel.InsertObject("IxviRo")
-        CType(o.Manage, IxviRo.OBJAccordion).AddNewTab()
-        SelectObject(o)
+    Private Sub OpenPage()
+        Using dlg As New OpenFileDialog With {.Filter = "Pages (*.pag)|*.pag"}
+            If dlg.ShowDialog() <> DialogResult.OK Then Return
+            m_kernel.OpenPage(dlg.FileName)
+        End Using
+        SelectObject(m_kernel.Objects.FirstOrDefault())
     End Sub
+
+    Private Sub SavePage()
+        Using dlg As New SaveFileDialog With {.Filter = "Pages (*.pag)|*.pag", .FileName = m_kernel.PagePath}
+            If dlg.ShowDialog() = DialogResult.OK Then m_kernel.SavePage(dlg.FileName)
+        End Using
+    End Sub
+
+    ''' <summary>The host's insert: the object through the plug-in loading, then its three sections.</summary>
+    Private Shared Function InsertAccordion(kernel As CLMKernel) As CLMObject
+        Dim o As CLMObject = kernel.InsertObject("IxviRo")
+        CType(o.Manage, IxviRo.OBJAccordion).AddNewTab()
+        Return o
+    End Function
 
     ''' <summary>Shows the object's settings panel, tabs, property grid, thumbnail and info.</summary>
     Private Sub SelectObject(o As CLMObject)

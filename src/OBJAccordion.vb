@@ -43,6 +43,10 @@ Partial Class OBJAccordion
             o.Lock = True
             allCanvasOffice.Add(o)
         Next
+        ' The old settings line holds six fields (size, passive, active and hover colours, gradient
+        ' flag and colour): bring them into the ten-field layout that Init documents.
+        m_accSettings = New String() {m_accSettings(0), m_accSettings(1), m_accSettings(5), m_accSettings(2), m_accSettings(5),
+            m_accSettings(3), m_accSettings(5), m_accSettings(4), m_accSettings(4), m_accSettings(4)}
         ' Rebuilt after the canvases are added, so its first line, the child count, equals the
         ' number of title lines.
         BuildM_Code()
@@ -80,7 +84,9 @@ Partial Class OBJAccordion
         m_ListLoadOldAcc.Clear()
         inActivate = False
 
-        ' Selects the first converted section. allCanvas is 1-based too.
+        ' Selects the first converted section. allCanvas is 1-based too. New canvases are
+        ' edit-visible, so the first is hidden first for selectTab not to return early.
+        m_kernel.SetEditVisibleStateToObject(allCanvas(1), 0)
         Me.selectTab(allCanvas(1))
         m_kernel.RaiseEventObjectMoved(-1)
         m_kernel.SelectObjectByName(ObjectName)
@@ -236,8 +242,8 @@ Partial Class OBJAccordion
                 End If
                 m_code = String.Concat(m_code, strIn, vbNewLine)
             Loop
-            ' Remove last lines feed char
-            m_code = m_code.Substring(0, m_code.Length() - 1)
+            ' Remove the last line break (both of its characters)
+            m_code = m_code.Substring(0, m_code.Length() - vbNewLine.Length)
             Me.m_bmpDraw = Nothing
             ' Drops the cached bitmap and reparses m_code, so titles, sizes and width are
             ' current after loading.

@@ -260,6 +260,60 @@ Namespace LMHypKernelWrp11
             If Not lang.Contains("-") Then lang = "en-US"
         End Sub
 
+        Private Const RecordMark As String = "[OBJECT]"
+
+        ''' <summary>The page file: the version, then for each object (parents first) its record and
+        ''' what its manage object saves.</summary>
+        Public Sub SavePage(file As String)
+            Dim fio As New KernFileIO.KernFileIO()
+            fio.WriteString(HostVersion)
+            For Each o In Objects
+                SaveTree(fio, o)
+            Next
+            IO.File.WriteAllText(file, fio.ToString())
+            PagePath = file
+        End Sub
+
+        Private Sub SaveTree(fio As KernFileIO.KernFileIO, o As CLMObject)
+            fio.WriteString(RecordMark & String.Join(vbTab, o.objectname, o.dllname, If(o.Parent Is Nothing, "", o.Parent.objectname),
+                                                     o.x, o.y, o.w, o.h, If(o.EditVisible, 1, 0), If(o.Lock, 1, 0)))
+            o.Manage.Save(fio)
+            For Each c In o.Children
+                SaveTree(fio, c)
+            Next
+        End Sub
+
+        ''' <summary>Reads a page file back: each object is made, placed, loaded; then each is activated.
+        ''' Lines that a Load left unread are passed over up to the next record.</summary>
+        Public Sub OpenPage(file As String)
+            NewPage()
+            PagePath = file
+            Dim fio As New KernFileIO.KernFileIO(IO.File.ReadAllText(file))
+            Dim line As String = ""
+            fio.LoadStringW(line)
+            m_pageVersion = VersionStringToDouble(line)
+            Dim loaded As New List(Of CLMObject)
+            Try
+                Do
+                    fio.LoadStringW(line)
+                    If Not line.StartsWith(RecordMark) Then Continue Do
+                    Dim f() As String = line.Substring(RecordMark.Length).Split(ControlChars.Tab)
+                    Dim parent As CLMObject = Nothing
+                    GetObjectFromName(f(2), parent)
+                    Dim o As CLMObject = CreateObject(f(1), f(0), parent)
+                    o.SetXYWH(CInt(f(3)), CInt(f(4)), CInt(f(5)), CInt(f(6)), False)
+                    o.EditVisible = (f(7) = "1")
+                    o.Lock = (f(8) = "1")
+                    o.Manage.Load(fio)
+                    loaded.Add(o)
+                Loop
+            Catch ex As EndOfStreamException
+            End Try
+            For Each o In loaded
+                o.Manage.OnActivated()
+            Next
+        End Sub
+
         ''' <summary>Draws each edit-visible object at its place, children over their parent.</summary>
         Public Sub DrawPage(g As Graphics)
             For Each o In Objects.ToArray()
@@ -269,7 +323,11 @@ Namespace LMHypKernelWrp11
 
         Private Sub DrawTree(g As Graphics, o As CLMObject, ox As Integer, oy As Integer)
             If Not o.EditVisible Then Return
-            o.Manage.Draw(g, ox + o.x, oy + o.y, o.w, o.h)
+            ' Each object draws from its own origin.
+            Dim state As Drawing2D.GraphicsState = g.Save()
+            g.TranslateTransform(ox + o.x, oy + o.y)
+            o.Manage.Draw(g, 0, 0, o.w, o.h)
+            g.Restore(state)
             For Each c In o.Children.ToArray()
                 DrawTree(g, c, ox + o.x, oy + o.y)
             Next

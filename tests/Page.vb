@@ -14,6 +14,12 @@ Friend Class Page
         Acc.AddNewTab()
     End Sub
 
+    ''' <summary>An accordion already on the open page.</summary>
+    Public Sub New(obj As CLMObject)
+        Me.Obj = obj
+        Acc = CType(obj.Manage, OBJAccordion)
+    End Sub
+
     Public Function Section(i As Integer) As CLMObject
         Return Obj.Children(i)
     End Function
@@ -59,5 +65,22 @@ Friend Module UserActions
         Dim tab As New TabPage()
         p.Acc.ShowTabElement(tab)
         Return CType(tab.Controls(0), TabAccordion)
+    End Function
+End Module
+
+Friend Module Files
+    ''' <summary>A path in a folder of the tests' own under the temporary folder.</summary>
+    Public Function TempFile(name As String) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "ixviro-tests")
+        Directory.CreateDirectory(dir)
+        Return Path.Combine(dir, name)
+    End Function
+
+    Public Function DataFile(name As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
+    End Function
+
+    Public Function OpenedAccordion() As OBJAccordion
+        Return CType(Page.Kernel.Objects(0).Manage, OBJAccordion)
     End Function
 End Module
