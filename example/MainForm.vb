@@ -18,18 +18,20 @@ Public Class MainForm
     ''' the page is written and the program ends without a window.</summary>
     Public Shared Sub Main(args() As String)
         Dim kernel As New CLMKernel()
-        Dim pageFile As String = Nothing, saveTo As String = Nothing
+        Dim pageFile As String = Nothing, saveTo As String = Nothing, exportTo As String = Nothing
         For i As Integer = 0 To args.Length - 1
             Select Case args(i)
                 Case "--save" : i += 1 : saveTo = args(i)
+                Case "--export" : i += 1 : exportTo = args(i)
                 Case Else : pageFile = args(i)
             End Select
         Next
         If pageFile Is Nothing Then InsertAccordion(kernel) Else kernel.OpenPage(pageFile)
-        If saveTo IsNot Nothing Then
+        If saveTo IsNot Nothing OrElse exportTo IsNot Nothing Then
             ' The page is drawn once, as the window would show it before a save.
             kernel.DrawPage(Graphics.FromImage(New Bitmap(1, 1)))
-            kernel.SavePage(saveTo)
+            If saveTo IsNot Nothing Then kernel.SavePage(saveTo)
+            If exportTo IsNot Nothing Then kernel.ExportPage(exportTo)
             Return
         End If
         Application.EnableVisualStyles()
@@ -45,6 +47,7 @@ Public Class MainForm
         file.DropDownItems.Add("&New page", Nothing, Sub() NewPage())
         file.DropDownItems.Add("&Open...", Nothing, Sub() OpenPage())
         file.DropDownItems.Add("&Save...", Nothing, Sub() SavePage())
+        file.DropDownItems.Add("&Export HTML...", Nothing, Sub() ExportPage())
         file.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         Dim edit As New ToolStripMenuItem("&Edit")
         edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() SelectObject(InsertAccordion(m_kernel)))
@@ -83,6 +86,12 @@ Public Class MainForm
     Private Sub SavePage()
         Using dlg As New SaveFileDialog With {.Filter = "Pages (*.pag)|*.pag", .FileName = m_kernel.PagePath}
             If dlg.ShowDialog() = DialogResult.OK Then m_kernel.SavePage(dlg.FileName)
+        End Using
+    End Sub
+
+    Private Sub ExportPage()
+        Using dlg As New SaveFileDialog With {.Filter = "HTML (*.html)|*.html"}
+            If dlg.ShowDialog() = DialogResult.OK Then m_kernel.ExportPage(dlg.FileName)
         End Using
     End Sub
 

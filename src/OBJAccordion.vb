@@ -471,8 +471,8 @@ Partial Class OBJAccordion
         m_kernel.GetCurrentHTMLName(name)
         Dim fi As IO.FileInfo = New IO.FileInfo(name)
         ' prepare directory
-        IO.Directory.CreateDirectory(fi.DirectoryName & "\images")
-        Return fi.DirectoryName & "\images\" & fi.Name.Substring(0, fi.Name.Length - fi.Extension.Length) & "_" & m_objectwrp.objectname & suffix & ".png"
+        IO.Directory.CreateDirectory(IO.Path.Combine(fi.DirectoryName, "images"))
+        Return IO.Path.Combine(fi.DirectoryName, "images", fi.Name.Substring(0, fi.Name.Length - fi.Extension.Length) & "_" & m_objectwrp.objectname & suffix & ".png")
     End Function
 
     Function Export2DImageToFile(ByVal action As String, ByVal suffix As String) As String

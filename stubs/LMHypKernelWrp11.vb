@@ -314,6 +314,46 @@ Namespace LMHypKernelWrp11
             Next
         End Sub
 
+        ''' <summary>Exports the page: the HTML file, and beside it its CSS and script. Each object writes
+        ''' its CSS (from the usual rule) and its layout around its children's; then its scripts.</summary>
+        Public Sub ExportPage(htmlFile As String)
+            m_htmlName = Path.GetFullPath(htmlFile)
+            Dim name As String = Path.GetFileNameWithoutExtension(m_htmlName)
+            Dim css As New KernFileIO.KernFileIO(), body As New KernFileIO.KernFileIO(), js As New KernFileIO.KernFileIO()
+            js.WriteString("var LMObjects = []; var objindex = 0;")
+            js.WriteString("function LMDiv(id) { return document.getElementById(id); }")
+            ' The host's own rule: a container holds its children's absolute places.
+            css.WriteString(".object-is-container{position:relative;}")
+            Dim all As New List(Of CLMObject)
+            For Each o In Objects
+                ExportTree(o, css, body, all)
+            Next
+            For z As Integer = 0 To all.Count - 1
+                all(z).Manage.ExportDHTMLOtherScriptNext(body, z + 1, js)
+                all(z).Manage.ExportToDHTML(js, all(z).objectname, "'" & all(z).objectname & "'")
+            Next
+            Dim folder As String = Path.GetDirectoryName(m_htmlName)
+            IO.File.WriteAllText(Path.Combine(folder, name & ".css"), css.ToString())
+            IO.File.WriteAllText(Path.Combine(folder, name & ".js"), js.ToString())
+            IO.File.WriteAllText(m_htmlName, String.Join(vbCrLf, "<!DOCTYPE html>", "<html><head><meta charset='utf-8'>",
+                "<link rel='stylesheet' href='" & name & ".css'>", "<script src='jquery.js'></script>",
+                "<script src='jquery-ui.js'></script>", "<script src='" & name & ".js'></script>", "</head><body>",
+                body.ToString() & "</body></html>"))
+        End Sub
+
+        Private Sub ExportTree(o As CLMObject, css As KernFileIO.KernFileIO, html As KernFileIO.KernFileIO, all As List(Of CLMObject))
+            all.Add(o)
+            Dim visible As String = If(o.IsInitialyVisible, "display:block;", "display:none;")
+            Dim rule As String = "#" & o.objectname & "{position:absolute;left:" & o.x & "px;top:" & o.y & "px;width:" & o.w & "px;height:" & o.h & "px;" & visible & "}"
+            o.Manage.ExportCSSObject(css, rule, "", o.objectname, all.Count, o.IsInitialyVisible, o.x, o.y, o.w, o.h)
+            Dim tab As Integer = 0
+            o.Manage.ExportHTMLLayoutObjectPre(html, "", "", "", o.objectname, tab)
+            For Each c In o.Children
+                ExportTree(c, css, html, all)
+            Next
+            o.Manage.ExportHTMLLayoutObjectNext(html, "", tab)
+        End Sub
+
         ''' <summary>Draws each edit-visible object at its place, children over their parent.</summary>
         Public Sub DrawPage(g As Graphics)
             For Each o In Objects.ToArray()

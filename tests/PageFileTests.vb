@@ -60,6 +60,8 @@ Public Class PageFileTests
         Assert.Equal({"8", "Color3", "Color5", "GlobalSelect", "Color5", "GlobalRollover", "Color5", "1", "1", "1"}, p.Acc.m_accSettings)
         p.Render().Dispose()
         Assert.Equal({"News", "Events"}, ShowPanel(p).sectionLBox.Items.Cast(Of String)().Select(Function(s) s.Split(" "c).Last()).ToArray())
+        Page.Kernel.ExportPage(TempFile("converted.html"))
+        Assert.Matches("<iframe id='\w+' src='(\.\./)+[^']*/data/news\.html'", IO.File.ReadAllText(TempFile("converted.html")))
         Dim file As String = TempFile("converted.pag")
         Page.Kernel.SavePage(file)
         Page.Kernel.OpenPage(file)
