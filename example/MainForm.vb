@@ -51,6 +51,8 @@ Public Class MainForm
         file.DropDownItems.Add("E&xit", Nothing, Sub() Close())
         Dim edit As New ToolStripMenuItem("&Edit")
         edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() SelectObject(InsertAccordion(m_kernel)))
+        edit.DropDownItems.Add("&Duplicate", Nothing, Sub() If m_kernel.Selected IsNot Nothing Then SelectObject(m_kernel.DuplicateObject(m_kernel.Selected)))
+        edit.DropDownItems.Add("Apply style &bag...", Nothing, Sub() ApplyStyleBag())
         menu.Items.AddRange({file, edit})
 
         Dim optionsPage As New TabPage("Options")
@@ -93,6 +95,16 @@ Public Class MainForm
         Using dlg As New SaveFileDialog With {.Filter = "HTML (*.html)|*.html"}
             If dlg.ShowDialog() = DialogResult.OK Then m_kernel.ExportPage(dlg.FileName)
         End Using
+    End Sub
+
+    ''' <summary>Hands a JSON style bag to the selected object.</summary>
+    Private Sub ApplyStyleBag()
+        If m_kernel.Selected Is Nothing Then Return
+        Using dlg As New OpenFileDialog With {.Filter = "Style bags (*.json)|*.json"}
+            If dlg.ShowDialog() <> DialogResult.OK Then Return
+            m_kernel.Selected.Manage.ApplyPropertyBag(IO.File.ReadAllText(dlg.FileName))
+        End Using
+        SelectObject(m_kernel.Selected)
     End Sub
 
     ''' <summary>The host's insert: the object through the plug-in loading, then its three sections.</summary>

@@ -1027,5 +1027,7 @@ Partial Class OBJAccordion
 
         Catch
         End Try
+        ' m_code carries the colours to the panel and the export, which reparse it.
+        BuildM_Code()
     End Sub
 End Class

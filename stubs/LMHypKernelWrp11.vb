@@ -127,6 +127,28 @@ Namespace LMHypKernelWrp11
             Return o
         End Function
 
+        ''' <summary>The host's duplicate: a new object of the same kind beside the original, with copies
+        ''' of its children, then CopyFrom.</summary>
+        Public Function DuplicateObject(o As CLMObject) As CLMObject
+            Dim copy As CLMObject = CopyTree(o, Nothing)
+            copy.x = o.x + o.w + 10
+            Return copy
+        End Function
+
+        Private Function CopyTree(o As CLMObject, parent As CLMObject) As CLMObject
+            Dim c As CLMObject = Nothing
+            GetObjectFromName(AddObjectNoDlgDim0(o.dllname), c)
+            If parent IsNot Nothing Then parent.AddChild(c.objectname)
+            c.SetXYWH(o.x, o.y, o.w, o.h, False)
+            c.EditVisible = o.EditVisible
+            c.Lock = o.Lock
+            For Each child In o.Children
+                CopyTree(child, c)
+            Next
+            c.Manage.CopyFrom(o.Manage)
+            Return c
+        End Function
+
         Public Sub FindColorInPalette(name As String, ByRef a As Double, ByRef r As Integer, ByRef g As Integer, ByRef b As Integer, ByRef alpha As Integer, index As Integer)
             Dim c As Color = ColorOf(name)
             a = c.A / 255.0 : r = c.R : g = c.G : b = c.B : alpha = c.A

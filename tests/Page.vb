@@ -33,7 +33,7 @@ Friend Class Page
     End Function
 
     Public Function Render() As Bitmap
-        Dim bmp As New Bitmap(500, 500)
+        Dim bmp As New Bitmap(900, 500)
         Using g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             Kernel.DrawPage(g)
