@@ -53,6 +53,7 @@ Public Class MainForm
         edit.DropDownItems.Add("&Insert accordion", Nothing, Sub() SelectObject(InsertAccordion(m_kernel)))
         edit.DropDownItems.Add("&Duplicate", Nothing, Sub() If m_kernel.Selected IsNot Nothing Then SelectObject(m_kernel.DuplicateObject(m_kernel.Selected)))
         edit.DropDownItems.Add("Apply style &bag...", Nothing, Sub() ApplyStyleBag())
+        edit.DropDownItems.Add("&Page-based dialog...", Nothing, Sub() OpenPageBasedDialog())
         menu.Items.AddRange({file, edit})
 
         Dim optionsPage As New TabPage("Options")
@@ -107,6 +108,17 @@ Public Class MainForm
         SelectObject(m_kernel.Selected)
     End Sub
 
+    ''' <summary>Opens the page-based dialog, as the host once did, on the selected accordion when it
+    ''' has no sections, else on a new one without sections.</summary>
+    Private Sub OpenPageBasedDialog()
+        Dim o As CLMObject = m_kernel.Selected
+        If o Is Nothing OrElse o.dllname <> "IxviRo" OrElse o.ChildCount() > 0 Then o = m_kernel.InsertObject("IxviRo")
+        Using dlg As New IxviRo.TabAccordions(CType(o.Manage, IxviRo.OBJAccordion), o)
+            dlg.ShowDialog(Me)
+        End Using
+        SelectObject(o)
+    End Sub
+
     ''' <summary>The host's insert: the object through the plug-in loading, then its three sections.</summary>
     Private Shared Function InsertAccordion(kernel As CLMKernel) As CLMObject
         Dim o As CLMObject = kernel.InsertObject("IxviRo")
@@ -125,7 +137,8 @@ Public Class MainForm
             m_kernel.SelectObjectByName(o.objectname)
             o.Manage.SetTabOptions(m_options)
             o.Manage.SetTabPosition(m_position)
-            o.Manage.ShowTabElement(m_settings)
+            ' An accordion without sections is page-based: its dialog edits it, not the panel.
+            If o.ChildCount() > 0 Then o.Manage.ShowTabElement(m_settings)
             m_grid.SelectedObject = o.Manage.GetPropertyClass()
             Dim bmp As New Bitmap(m_thumb.Width, m_thumb.Height)
             Using g As Graphics = Graphics.FromImage(bmp)

@@ -59,7 +59,7 @@ Partial Class TabAccordions
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(TabAccordion))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(TabAccordions))
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.ButOk = New System.Windows.Forms.Button
         Me.ButCancel = New System.Windows.Forms.Button

@@ -84,3 +84,43 @@ Friend Module Files
         Return CType(Page.Kernel.Objects(0).Manage, OBJAccordion)
     End Function
 End Module
+
+''' <summary>Answers the modal windows that a click opens, in the order they come, as a user would.</summary>
+Friend Module ModalAnswers
+    Public Sub Answering(click As Action, ParamArray answers() As Action(Of Form))
+        Dim pending As New Queue(Of Action(Of Form))(answers)
+        Dim answered As New HashSet(Of Form)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick,
+                Sub()
+                    answered.RemoveWhere(Function(f) Not f.Visible)
+                    Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso Not answered.Contains(f))
+                    If top Is Nothing OrElse pending.Count = 0 Then Return
+                    answered.Add(top)
+                    pending.Dequeue()(top)
+                End Sub
+            timer.Start()
+            click()
+        End Using
+        Assert.Empty(pending)
+    End Sub
+
+    ''' <summary>Types the text (when given) in the window's text box and presses its OK button.</summary>
+    Public Function Typing(Optional text As String = Nothing) As Action(Of Form)
+        Return Sub(f)
+                   If text IsNot Nothing Then AllControls(f).OfType(Of TextBox)().First().Text = text
+                   AllControls(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    Public Function ChoosingPage(name As String) As Action(Of Form)
+        Return Sub(f)
+                   CType(f, LMWebCreatorKernelRes11.FormPageChooser).PageName = name
+                   Typing()(f)
+               End Sub
+    End Function
+
+    Private Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+End Module
