@@ -90,19 +90,27 @@ Friend Module ModalAnswers
     Public Sub Answering(click As Action, ParamArray answers() As Action(Of Form))
         Dim pending As New Queue(Of Action(Of Form))(answers)
         Dim answered As New HashSet(Of Form)
+        Dim unexpected As Integer = 0
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
                     answered.RemoveWhere(Function(f) Not f.Visible)
                     Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal AndAlso Not answered.Contains(f))
-                    If top Is Nothing OrElse pending.Count = 0 Then Return
+                    If top Is Nothing Then Return
                     answered.Add(top)
+                    If pending.Count = 0 Then
+                        ' A window the test did not expect is closed, not left waiting.
+                        unexpected += 1
+                        top.Close()
+                        Return
+                    End If
                     pending.Dequeue()(top)
                 End Sub
             timer.Start()
             click()
         End Using
         Assert.Empty(pending)
+        Assert.Equal(0, unexpected)
     End Sub
 
     ''' <summary>Types the text (when given) in the window's text box and presses its OK button.</summary>
