@@ -756,13 +756,12 @@ Partial Class OBJAccordion
         Dim a As OBJAccordion
         a = CType(obj, OBJAccordion)
         m_code = a.m_code
-        ' m_titles and m_accSettings are assigned by reference, so both objects share the same
-        ' list and array until parseCode replaces them.
-        m_titles = a.m_titles
-        m_accSettings = a.m_accSettings
+        ' The copy gets its own titles, settings and font, with the same values.
+        m_titles = New ArrayList(a.m_titles)
+        m_accSettings = a.m_accSettings.Clone()
         m_height = a.m_height
         m_width = a.m_width
-        m_clf = a.m_clf
+        m_clf.fontcolorStr = a.m_clf.fontcolorStr
         m_tSize = a.m_tSize
     End Sub
 

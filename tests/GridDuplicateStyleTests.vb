@@ -33,11 +33,18 @@ Public Class GridDuplicateStyleTests
         Assert.Equal(p.Acc.m_code, copy.Acc.m_code)
         Assert.Equal(p.Acc.m_clf.fontcolorStr, copy.Acc.m_clf.fontcolorStr)
         Using bmp As Bitmap = p.Render()
-            For x As Integer = 0 To p.Obj.w - 1 Step 3
-                For y As Integer = 0 To p.Obj.h - 1 Step 3
-                    Assert.Equal(bmp.GetPixel(p.Obj.x + x, p.Obj.y + y), bmp.GetPixel(copy.Obj.x + x, copy.Obj.y + y))
+            ' A bag applied to the copy leaves the original's settings and drawing as they were.
+            Dim settings() As String = p.Acc.m_accSettings.ToArray()
+            copy.Acc.ApplyPropertyBag("{""BackgroundColor1p"":""Color4"",""BackgroundColor2p"":""Color4"",""BackgroundColor1a"":""Color6"",""BackgroundColor2a"":""Color6""}")
+            Assert.Equal(settings, p.Acc.m_accSettings)
+            Using styled As Bitmap = p.Render()
+                For x As Integer = 0 To p.Obj.w - 1 Step 3
+                    For y As Integer = 0 To p.Obj.h - 1 Step 3
+                        Assert.Equal(bmp.GetPixel(p.Obj.x + x, p.Obj.y + y), bmp.GetPixel(copy.Obj.x + x, copy.Obj.y + y))
+                        Assert.Equal(bmp.GetPixel(p.Obj.x + x, p.Obj.y + y), styled.GetPixel(p.Obj.x + x, p.Obj.y + y))
+                    Next
                 Next
-            Next
+            End Using
         End Using
     End Sub
 
