@@ -82,10 +82,6 @@ Public Class TabAccordions
         End If
         ' Refreshes Clf.lfHeight from tSize before Clf is written out.
         FillLogfontStruct(lf)
-        ' With no sections m_code is left as it was and the dialog just closes.
-        If nbelts <= 0 Then
-            GoTo JumpAbort
-        End If
         ' m_code layout, one item per line: section count N, N section names, N page names,
         ' height, width, font string, then one comma line with text size, passive, active and
         ' hover colours, gradient flag 1 or 0, and gradient colour. With N = 2 that is 9 lines,
@@ -110,7 +106,6 @@ Public Class TabAccordions
         m_objAccordion.m_code += hoverlibcol.Couleur & ","
         m_objAccordion.m_code += CType(test, String) & ","
         m_objAccordion.m_code += gradientlibcol.Couleur
-JumpAbort:
         Close()
     End Sub
 
@@ -150,7 +145,9 @@ JumpAbort:
             Loop Until (i > 100)
             ' FillAccordionTab has filled both lists by now; selecting index 0 loads that
             ' section's page into txtFilename.
-            sectionCBox.SelectedIndex = 0
+            If sectionCBox.Items.Count > 0 Then
+                sectionCBox.SelectedIndex = 0
+            End If
             heightNUD.Value = VecteurFreeText(VecteurFreeText(0) * 2 + 1)
             widthNUD.Value = VecteurFreeText(VecteurFreeText(0) * 2 + 2)
             Clf.fontcolorStr = VecteurFreeText(VecteurFreeText(0) * 2 + 3)
@@ -378,7 +375,7 @@ JumpAbort:
     End Sub
 
     Private Sub Panel2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel2.Paint
-        ' Nothing is drawn until at least one section has produced m_code.
+        ' Nothing is drawn until preview or OK has produced m_code.
         If (m_objAccordion.m_code <> "") Then
             m_objAccordion.Draw(e.Graphics, 0, 0, Panel2.Width, Panel2.Height)
         End If
@@ -399,9 +396,6 @@ JumpAbort:
             test = 1
         End If
         FillLogfontStruct(lf)
-        If nbelts <= 0 Then
-            GoTo JumpAbort
-        End If
         m_objAccordion.m_code = nbelts.ToString & vbNewLine
         For i = 0 To bellows.Count - 1
             m_objAccordion.m_code += (sectionCBox.Items.Item(i) & vbNewLine)
@@ -421,7 +415,6 @@ JumpAbort:
         m_objAccordion.m_code += hoverlibcol.Couleur & ","
         m_objAccordion.m_code += CType(test, String) & ","
         m_objAccordion.m_code += gradientlibcol.Couleur
-JumpAbort:
         UpdatePreview()
 
     End Sub

@@ -77,6 +77,15 @@ Public Class PageBasedDialogTests
         PressDialogKey(dlg, Keys.Enter)
         Assert.Equal(DialogResult.OK, dlg.DialogResult)
         Assert.Equal("1|News|.\news.pag|300", String.Join("|", Split(acc.m_code, vbCrLf).Take(4)))
+        ' Deleting the last section is written too, and the dialog opens again on none.
+        dlg = Open(acc.m_code, obj)
+        dlg.deleteBtn.PerformClick()
+        dlg.ButOk.PerformClick()
+        Assert.Equal("0|300|200", String.Join("|", Split(acc.m_code, vbCrLf).Take(3)))
+        dlg = Open(acc.m_code, obj)
+        Assert.Empty(dlg.sectionCBox.Items)
+        Assert.Equal(300D, dlg.heightNUD.Value)
+        dlg.Close()
     End Sub
 
     Private Shared Sub PressDialogKey(f As Form, key As Keys)
