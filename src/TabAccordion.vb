@@ -409,9 +409,9 @@ Public Class TabAccordion
 
     Private Sub orderupBut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles orderupBut.Click
         If Not m_blnInitDone Then Exit Sub
-        m_kernel.UndoPropertyMarkBegin(False)
         ' The top section cannot move up.
         If sectionLBox.SelectedIndex = 0 Then Exit Sub
+        m_kernel.UndoPropertyMarkBegin(False)
         Dim i As Int32 = m_objAccordion.getSelectedTabIndex()
         Dim title As String = m_titles(i)
         m_titles.RemoveAt(i)
@@ -428,9 +428,9 @@ Public Class TabAccordion
 
     Private Sub orderdownBut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles orderdownBut.Click
         If Not m_blnInitDone Then Exit Sub
-        m_kernel.UndoPropertyMarkBegin(False)
         ' The bottom section cannot move down.
         If sectionLBox.SelectedIndex = sectionLBox.Items.Count - 1 Then Exit Sub
+        m_kernel.UndoPropertyMarkBegin(False)
         Dim i As Int32 = m_objAccordion.getSelectedTabIndex()
         Dim title As String = m_titles(i)
         m_titles.RemoveAt(i)
