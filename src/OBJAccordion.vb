@@ -289,6 +289,7 @@ Partial Class OBJAccordion
                 maxlgTitle = lgTitre
             End If
         Next
+        tmpFont.Dispose()
         ' The width only grows. It becomes at least the widest title plus 30 px and is never
         ' reduced here.
         If (m_width < maxlgTitle + 30) Then
@@ -365,6 +366,7 @@ Partial Class OBJAccordion
         Next
         d = 0
         For i As Integer = 1 To nbTabs
+            gp.Dispose()
             gp = New System.Drawing.Drawing2D.GraphicsPath()
             AddRoundRect(gp, 1 + xi, 1 + yi + d, wi - 3, barHeight, ovalDiameter)
             ' i counts bars from 1, while activeTab is 0-based.
@@ -376,6 +378,7 @@ Partial Class OBJAccordion
             d = d + barHeight + 1
 
         Next
+        gp.Dispose()
         gp = New System.Drawing.Drawing2D.GraphicsPath()
         AddRoundRect(gp, xi, yi + d, wi - 2, m_height + 2, ovalDiameter)
 
@@ -390,6 +393,10 @@ Partial Class OBJAccordion
             d = d + barHeight + 1
         Next
         gp.Dispose()
+        titleBarFont.Dispose()
+        hoveringPen.Dispose()
+        If activeBrush IsNot Nothing Then activeBrush.Dispose()
+        If inactiveBrush IsNot Nothing Then inactiveBrush.Dispose()
     End Sub
 
     Public Overrides Sub DrawThumbnail(ByVal graf As System.Drawing.Graphics, ByVal wi As Integer, ByVal hi As Integer)
@@ -458,6 +465,9 @@ Partial Class OBJAccordion
         ' The path depends only on the page, object name and state, so every export for a
         ' given state targets the same file.
         bit.Save(newBackname, Imaging.ImageFormat.Png)
+        If bru IsNot Nothing Then bru.Dispose()
+        g.Dispose()
+        bit.Dispose()
         Return newBackname
     End Function
 
@@ -486,7 +496,7 @@ Partial Class OBJAccordion
 
         alpha = a * 255
         Dim backtrans As Boolean = False
-        If (a < 255) Then
+        If (alpha < 255) Then
             backtrans = True
         End If
 
@@ -679,7 +689,7 @@ Partial Class OBJAccordion
             ' ObjectName, so the rules apply only while the two are equal.
             fio.WriteString("#bellow" & userid & "_" & (i + 1).ToString() & "{padding:0px; margin:0px; top:0px; border-radius:0px}")
             ' The title size is m_tSize in points.
-            fio.WriteString("#bellowTitle" & userid & "_" & (i + 1).ToString() & "{ font-family:'" & fontname & "'; color:" & storedir & ";" & mtxt & " font-size:" & m_tSize & "pt;margin-left:-5px;paddin-left:-5px}")
+            fio.WriteString("#bellowTitle" & userid & "_" & (i + 1).ToString() & "{ font-family:'" & fontname & "'; color:" & storedir & ";" & mtxt & " font-size:" & m_tSize & "pt;margin-left:-5px;padding-left:-5px}")
         Next
         fio.WriteString("#" & userid & " .ui-state-default, #" & userid & " .ui-widget-content .ui-state-default, #" & userid & " .ui-widget-header .ui-state-default { border: 1px solid #d3d3d3; background:" & suffix3 & " 50% 50% repeat-x ; font-weight: normal; color: #555555; }")
         fio.WriteString("#" & userid & " .ui-state-active, #" & userid & " .ui-widget-content .ui-state-active, #" & userid & " .ui-widget-header .ui-state-active { border: 1px solid #aaaaaa; background:" & suffix1 & " 50% 50% repeat-x; font-weight: normal; color: #212121; }")
@@ -725,6 +735,7 @@ Partial Class OBJAccordion
         Else
             fiojs.WriteString("$(function() {$( '#" + ObjectName + "' ).accordion().accordion({collapsible:true, active:false}); });")
         End If
+        Return True
     End Function
 
 
