@@ -9,7 +9,7 @@ Partial Public Class OBJAccordion
     ''' Title font size in points, mirrored in m_accSettings(0). It also sets the bar height,
     ''' (m_tSize + 1) * 3.
     ''' </summary>
-    Public m_tSize As Long ' size of base tile !
+    Public m_tSize As Long
     Public m_clf As LMUtilRes11.CLogFont
     Public m_code As String = ""
     Public m_titles As New ArrayList()
