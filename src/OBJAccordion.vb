@@ -27,7 +27,7 @@ Partial Class OBJAccordion
         End If
         inActivate = True
         Dim allCanvas As Collection = New Collection()
-        Dim allCanvasOffice As Collection = New Collection()
+        Dim allCanvasObjects As Collection = New Collection()
         m_kernel.UndoStop()
         ' This first pass only creates the section canvases, so BuildM_Code and ReGenerate see
         ' the final child count before any iframe is placed.
@@ -41,7 +41,7 @@ Partial Class OBJAccordion
             allCanvas.Add(strBackgroundCanvas)
             Me.m_objectwrp.AddChild(strBackgroundCanvas)
             o.Lock = True
-            allCanvasOffice.Add(o)
+            allCanvasObjects.Add(o)
         Next
         ' The old settings line holds six fields (size, passive, active and hover colours, gradient
         ' flag and colour): bring them into the ten-field layout that Init documents.
@@ -52,35 +52,35 @@ Partial Class OBJAccordion
         BuildM_Code()
         ReGenerate()
 
-        ' allCanvasOffice is a VB Collection, which is 1-based, so the n-th queued page goes
+        ' allCanvasObjects is a VB Collection, which is 1-based, so the n-th queued page goes
         ' into the n-th canvas added above.
         Dim i As Integer = 1
         For Each itm In m_ListLoadOldAcc
-            Dim ifrOffice As String = m_kernel.AddObjectNoDlgDim0("LMIFRAME")
+            Dim iframeName As String = m_kernel.AddObjectNoDlgDim0("LMIFRAME")
             Dim manageKernel As KernManage.CKernelManage = New KernManage.CKernelManage()
-            Dim iframe As LMIFrame.OBJIFrame = manageKernel.GetManageObjectFromName(m_kernel, ifrOffice)
+            Dim iframe As LMIFrame.OBJIFrame = manageKernel.GetManageObjectFromName(m_kernel, iframeName)
             If iframe Is Nothing Then
                 Return False
             End If
             ' itm is already an absolute path, because Load converted it with
             ' FileToAbsolutePath.
             iframe.m_src = itm
-            Dim ofd As LMHypKernelWrp11.CLMObject = allCanvasOffice(i)
+            Dim ofd As LMHypKernelWrp11.CLMObject = allCanvasObjects(i)
             i += 1
 
             Dim o As LMHypKernelWrp11.CLMObject = Nothing
-            m_kernel.GetObjectFromName(ifrOffice, o)
-            ofd.AddChild(ifrOffice)
+            m_kernel.GetObjectFromName(iframeName, o)
+            ofd.AddChild(iframeName)
             ' The iframe fills its section canvas from the canvas origin. ReflectSizeChange
             ' makes the kernel apply the new geometry.
             o.x = 0
             o.w = ofd.w
             o.y = 0
             o.h = ofd.h
-            m_kernel.ReflectSizeChange(ifrOffice)
+            m_kernel.ReflectSizeChange(iframeName)
         Next
 
-        ' Finished after reading all Accordion-Seiten
+        ' Finished after reading all accordion pages
         m_ListLoadOldAcc.Clear()
         inActivate = False
 
@@ -138,7 +138,7 @@ Partial Class OBJAccordion
 
     Public Overrides ReadOnly Property ObjectName As String
         Get
-            'Récupere le nom de l'objet
+            ' Gets the object's name
             If m_objectwrp Is Nothing Then
                 Return ""
             Else
@@ -325,12 +325,10 @@ Partial Class OBJAccordion
         Dim b As Integer
         Dim alpha As Integer
         Dim a As Double
-        Dim styleGradient As Integer = 5
 
         Dim col1 As System.Drawing.Color
         Dim col2 As System.Drawing.Color
 
-        alpha = a * 255
         m_kernel.FindColorInPalette(m_accSettings(3), a, r, g, b, alpha, -1)
         alpha = a * 255
         ' a is scaled by 255 to a byte alpha. Color.FromArgb throws if the result falls
@@ -409,13 +407,10 @@ Partial Class OBJAccordion
     ''' value leaves the image unfilled.
     ''' </summary>
     Function ExportDrawToFile(ByVal backtrans As Boolean, ByVal action As String, ByVal addon As String) As String
-        Dim suffix As String = ""
-        Dim w As Integer = m_objectwrp.w
-        Dim h As Integer = m_objectwrp.h
         Dim barHeight As Integer = (m_tSize + 1) * 3
         ' The 32-bit ARGB format keeps the colour alpha in the exported image.
         Dim bit As Bitmap = New Bitmap(m_width, barHeight + 10, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
-        Dim newBackname As String = ExportCreateFilename(suffix & addon)
+        Dim newBackname As String = ExportCreateFilename(addon)
         Dim g As Graphics = Graphics.FromImage(bit)
         Dim a As Double
         Dim r As Integer
@@ -491,7 +486,6 @@ Partial Class OBJAccordion
         Dim greenpart As Integer
         Dim bleu As Integer
         Dim alpha As Integer
-        Dim name As String = ""
         m_kernel.FindColorInPalette(action, a, r, greenpart, bleu, alpha, -1)
 
         alpha = a * 255
@@ -542,7 +536,7 @@ Partial Class OBJAccordion
         Dim backColor As String = obj.GetBackgroundColor()
         ' When frame CSS is present, the canvas rule is left unchanged and nothing is written
         ' here.
-        If strCSSFrame.Count() > 0 Then
+        If strCSSFrame.Length > 0 Then
             Return True
         End If
         strCSSObj = strCSSObj.Replace("position:absolute;", "")
@@ -552,9 +546,9 @@ Partial Class OBJAccordion
         strCSSObj = strCSSObj.Replace("top:" & y & "px;", "")
         strCSSObj = strCSSObj.Replace("width:" & w & "px;", "")
         strCSSObj = strCSSObj.Replace("height:" & h & "px;", "height:" & (h + 4).ToString() & "px;")
-        Dim listeOfRep() As String
-        m_objectwrp.GetChildsName(listeOfRep)
-        For i As Integer = 0 To listeOfRep.Length - 1
+        Dim childNames() As String
+        m_objectwrp.GetChildsName(childNames)
+        For i As Integer = 0 To childNames.Length - 1
             ' Removes any display rule, so visibility is left to the accordion script.
             strCSSObj = strCSSObj.Replace("display:none;", "")
             strCSSObj = strCSSObj.Replace("display:block;", "")
@@ -563,16 +557,13 @@ Partial Class OBJAccordion
         ' Every closing brace is replaced, so the padding is added to each rule in strCSSObj.
         strCSSObj = strCSSObj.Replace("}", MyBase.GetPaddingCSSString() & "}")
 
-        Dim strCSSObjPrefixAlpha As String = ""
         ' This tests the accordion's child count, the same test
         ' OverwriteExportHTMLLayoutObjectPre uses to decide whether to write the Alpha and
         ' NoAlpha divs. The two must stay in step.
         If (m_objectwrp.ChildCount() = 0) Then
             strCSSObj = strCSSObj.Replace("}", backColor & "}")
-            strCSSObj = strCSSObj & strCSSObjPrefixAlpha
             obj.BaseExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
         Else
-            strCSSObj = strCSSObj & strCSSObjPrefixAlpha
             obj.BaseExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
 
             ' The background moves to a full-size absolute Alpha layer. NoAlpha is positioned
@@ -589,12 +580,12 @@ Partial Class OBJAccordion
     ''' </summary>
     Function OverwriteExportHTMLLayoutObjectPre(ByVal obj As OBJCanvas, ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
         Dim titleLine As String
-        Dim listeOfRep() As String
-        m_objectwrp.GetChildsName(listeOfRep)
-        For i As Integer = 0 To listeOfRep.Length - 1
+        Dim childNames() As String
+        m_objectwrp.GetChildsName(childNames)
+        For i As Integer = 0 To childNames.Length - 1
             ' Only the child whose name is userid gets a header. Its index picks the title and
             ' numbers the ids from 1. If userid is not a child, no header is written.
-            If listeOfRep(i) = userid Then
+            If childNames(i) = userid Then
                 ' Only the first header is marked expanded and selected.
                 If (i = 0) Then
                     titleLine = "<div id='" & Me.ObjectName & "Header" & (i + 1).ToString & "' aria-expanded='true' aria-selected='true'>" + "<a href='#' id='bellowTitle" & Me.ObjectName & "_" & (i + 1).ToString & "'>" & m_titles(i).ToString() & "</a></div>"
@@ -626,58 +617,52 @@ Partial Class OBJAccordion
     ''' </summary>
     Public Overrides Function ExportCSSObject(ByVal fio As KernFileIO.KernFileIO, ByVal strCSSObj As String, ByVal strCSSFrame As String, ByVal userid As String, ByVal zindex As Integer, ByVal visible As Boolean, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer) As Boolean
         parseCode()
-        Dim a As Double
-        Dim axr As Integer
-        Dim ufoundrayon As Integer
-
-        Dim suffix1 As String = "active"
-        Dim storedir As String
-        Dim duration As Boolean = True
-        Dim suffix3 As String = "passive"
-        Dim suffix4 As String = "hover"
-        Dim sfont As String = "font-style:italic;"
-        Dim solineStrike As String = ""
+        Dim activeImage As String = "active"
+        Dim titleColor As String
+        Dim passiveImage As String = "passive"
+        Dim hoverImage As String = "hover"
+        Dim italic As String = "font-style:italic;"
+        Dim decoration As String = ""
         Dim bold As String = "font-weight: " & m_clf.lfWeight & ";"
-        axr = a * 255
-        storedir = "rgb(" & m_clf.col.R & "," & m_clf.col.G & "," & m_clf.col.B & ")"
-        Dim mimagePath2DOutputFile As String
+        titleColor = "rgb(" & m_clf.col.R & "," & m_clf.col.G & "," & m_clf.col.B & ")"
+        Dim imagePath As String
 
         ' One PNG is made per state. The CSS below refers to them by paths relative to the web
         ' page.
-        mimagePath2DOutputFile = Export2DImageToFile(m_accSettings(3), suffix1)
-        suffix1 = "url(" & m_kernel.FileToRelatifPathWeb(mimagePath2DOutputFile) & ")"
-        mimagePath2DOutputFile = Export2DImageToFile(m_accSettings(1), suffix3)
-        suffix3 = "url(" & m_kernel.FileToRelatifPathWeb(mimagePath2DOutputFile) & ")"
-        mimagePath2DOutputFile = Export2DImageToFile(m_accSettings(5), suffix4)
-        suffix4 = "url(" & m_kernel.FileToRelatifPathWeb(mimagePath2DOutputFile) & ")"
+        imagePath = Export2DImageToFile(m_accSettings(3), activeImage)
+        activeImage = "url(" & m_kernel.FileToRelatifPathWeb(imagePath) & ")"
+        imagePath = Export2DImageToFile(m_accSettings(1), passiveImage)
+        passiveImage = "url(" & m_kernel.FileToRelatifPathWeb(imagePath) & ")"
+        imagePath = Export2DImageToFile(m_accSettings(5), hoverImage)
+        hoverImage = "url(" & m_kernel.FileToRelatifPathWeb(imagePath) & ")"
 
         If (m_clf.lfItalic = 0) Then
-            sfont = ""
+            italic = ""
         End If
         ' Underline and strike-out each add a text-decoration declaration. When both are set,
         ' the later line-through wins in CSS.
         If (m_clf.lfUnderline = 1) Then
-            solineStrike = solineStrike & " text-decoration: underline;"
+            decoration = decoration & " text-decoration: underline;"
         End If
         If (m_clf.lfStrikeOut = 1) Then
-            solineStrike = solineStrike & " text-decoration: line-through;"
+            decoration = decoration & " text-decoration: line-through;"
         End If
 
         Dim fontname As String = m_clf.lfFaceName
         ' Face names store spaces as "~".
         fontname = fontname.Replace("~", " ")
-        Dim mtxt As String = sfont & solineStrike & bold
+        Dim fontStyle As String = italic & decoration & bold
 
         MyBase.ExportCSSObject(fio, strCSSObj, strCSSFrame, userid, zindex, visible, x, y, w, h)
         fio.WriteString("#" & userid & " .ui-icon { display: none; padding:0px; margin:0px; }")
         Dim manageKernel As KernManage.CKernelManage = New KernManage.CKernelManage()
         Dim canvas As LMCanvas.OBJCanvas = Nothing
 
-        Dim listeOfRep() As String
-        m_objectwrp.GetChildsName(listeOfRep)
+        Dim childNames() As String
+        m_objectwrp.GetChildsName(childNames)
         Dim nbTabs As Integer = m_objectwrp.ChildCount() 'Get Number of Tabs
         For i As Integer = 0 To nbTabs - 1
-            canvas = manageKernel.GetManageObjectFromName(m_kernel, listeOfRep(i))
+            canvas = manageKernel.GetManageObjectFromName(m_kernel, childNames(i))
             ' The hooks are set here, so they apply to every later export of these canvases.
             canvas.FctOverwriteExportCSSObject = AddressOf OverwriteCanvasExportCSSObject
             canvas.FctOverwriteExportHTMLLayoutObjectPre = AddressOf OverwriteExportHTMLLayoutObjectPre
@@ -689,19 +674,17 @@ Partial Class OBJAccordion
             ' ObjectName, so the rules apply only while the two are equal.
             fio.WriteString("#bellow" & userid & "_" & (i + 1).ToString() & "{padding:0px; margin:0px; top:0px; border-radius:0px}")
             ' The title size is m_tSize in points.
-            fio.WriteString("#bellowTitle" & userid & "_" & (i + 1).ToString() & "{ font-family:'" & fontname & "'; color:" & storedir & ";" & mtxt & " font-size:" & m_tSize & "pt;margin-left:-5px;padding-left:-5px}")
+            fio.WriteString("#bellowTitle" & userid & "_" & (i + 1).ToString() & "{ font-family:'" & fontname & "'; color:" & titleColor & ";" & fontStyle & " font-size:" & m_tSize & "pt;margin-left:-5px;padding-left:-5px}")
         Next
-        fio.WriteString("#" & userid & " .ui-state-default, #" & userid & " .ui-widget-content .ui-state-default, #" & userid & " .ui-widget-header .ui-state-default { border: 1px solid #d3d3d3; background:" & suffix3 & " 50% 50% repeat-x ; font-weight: normal; color: #555555; }")
-        fio.WriteString("#" & userid & " .ui-state-active, #" & userid & " .ui-widget-content .ui-state-active, #" & userid & " .ui-widget-header .ui-state-active { border: 1px solid #aaaaaa; background:" & suffix1 & " 50% 50% repeat-x; font-weight: normal; color: #212121; }")
-        fio.WriteString("#" & userid & " .ui-state-hover, #" & userid & " .ui-widget-content .ui-state-hover  { border: 1px solid #999999; background:" & suffix4 & " 50% 50% repeat-x; font-weight: normal; color: #212121; }")
+        fio.WriteString("#" & userid & " .ui-state-default, #" & userid & " .ui-widget-content .ui-state-default, #" & userid & " .ui-widget-header .ui-state-default { border: 1px solid #d3d3d3; background:" & passiveImage & " 50% 50% repeat-x ; font-weight: normal; color: #555555; }")
+        fio.WriteString("#" & userid & " .ui-state-active, #" & userid & " .ui-widget-content .ui-state-active, #" & userid & " .ui-widget-header .ui-state-active { border: 1px solid #aaaaaa; background:" & activeImage & " 50% 50% repeat-x; font-weight: normal; color: #212121; }")
+        fio.WriteString("#" & userid & " .ui-state-hover, #" & userid & " .ui-widget-content .ui-state-hover  { border: 1px solid #999999; background:" & hoverImage & " 50% 50% repeat-x; font-weight: normal; color: #212121; }")
         fio.WriteString("#" & userid & " .ui-widget-content{background: none;}")
         Return True
     End Function
 
     'Build div before children with IxviRo id.
     Public Overrides Function ExportHTMLLayoutObjectPre(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameStart As String, ByVal strFrameEnd As String, ByVal alt As String, ByVal userid As String, ByRef tab As Integer) As Boolean
-        Dim text As String = ""
-        Dim titleline As String = ""
         parseCode()
 
         ' The script from ExportDHTMLOtherScriptNext turns this div into the accordion.
@@ -713,9 +696,6 @@ Partial Class OBJAccordion
 
     'Close div.
     Public Overrides Function ExportHTMLLayoutObjectNext(ByVal fio As KernFileIO.KernFileIO, ByVal strFrameEnd As String, ByRef tab As Integer) As Boolean
-
-        If CoreCtx.IsMobile Then
-        End If
 
         fio.WriteString("</div>")
         Return True
@@ -903,11 +883,9 @@ Partial Class OBJAccordion
         Dim nbTab As Integer = m_objectwrp.ChildCount
         Dim barHeight As Integer = (m_tSize + 1) * 3
         Dim top As Integer = nbTab * (barHeight + 1) + 2
-        Dim height As Integer = m_objectwrp.h - top + (-1)
-        Dim mnCanvas As LMCanvas.OBJCanvas = Nothing
+        Dim height As Integer = m_objectwrp.h - top - 1
         Dim childListName() As String
         m_objectwrp.GetChildsName(childListName)
-        Dim manageKernel As KernManage.CKernelManage = New KernManage.CKernelManage()
         For i As Integer = 0 To childListName.Length() - 1
             Dim objChildName As String = childListName(i)
             Dim ofd As LMHypKernelWrp11.CLMObject = Nothing
@@ -925,13 +903,13 @@ Partial Class OBJAccordion
     Private Sub SetTitles()
         Dim manageKernel As KernManage.CKernelManage = New KernManage.CKernelManage()
         Dim mdcanvas As LMCanvas.OBJCanvas = Nothing
-        Dim listeOfRep() As String
-        m_objectwrp.GetChildsName(listeOfRep)
-        For i As Integer = 0 To listeOfRep.Length - 1
-            Dim objname As String = listeOfRep(i)
+        Dim childNames() As String
+        m_objectwrp.GetChildsName(childNames)
+        For i As Integer = 0 To childNames.Length - 1
+            Dim objname As String = childNames(i)
             Dim ofd As LMHypKernelWrp11.CLMObject = Nothing
             m_kernel.GetObjectFromName(objname, ofd)
-            mdcanvas = manageKernel.GetManageObjectFromName(m_kernel, listeOfRep(i))
+            mdcanvas = manageKernel.GetManageObjectFromName(m_kernel, childNames(i))
             mdcanvas.m_Title = m_titles(i)
         Next
     End Sub
