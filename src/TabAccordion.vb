@@ -1,4 +1,4 @@
-imports LMWebCreatorKernelRes11
+Imports LMWebCreatorKernelRes11
 ''' <summary>
 ''' Settings panel for one accordion object. The sections are the accordion's child canvases, and
 ''' their titles are kept by position in m_titles.
@@ -56,14 +56,14 @@ Public Class TabAccordion
 
     Sub New(ByVal objmanage As OBJAccordion, ByVal obj As LMHypKernelWrp11.CLMObject)
         MyBase.New()
-        Dim m_lang As String, langs As String()
+        Dim appLanguage As String, langs As String()
         m_objAccordion = objmanage
         m_objwrp = obj
         m_objwrp.GetKernel(m_kernel)
-        m_kernel.GetAppliactionLanguage(m_lang)
+        m_kernel.GetAppliactionLanguage(appLanguage)
         ' The language string must contain a hyphen, for example "en-US" gives "en" and "US".
         ' Without one, langs(1) throws.
-        langs = m_lang.Split("-")
+        langs = appLanguage.Split("-")
         lang = langs(0)
         slang = langs(1)
         ' A height of -11 at 96 dpi is 8.25 pt, which tSize stores as 8. Weight 400 is the normal
@@ -119,12 +119,12 @@ Public Class TabAccordion
             Dim sizes() As String = Split(sections(sections.Length - 1), ",")
             Dim i As Integer
 
-            Dim linctitles As Integer = CInt(sections(0))
-            For i = 1 To linctitles
+            Dim titleCount As Integer = CInt(sections(0))
+            For i = 1 To titleCount
                 m_titles.Add(sections(i))
             Next
 
-            Clf.fontcolorStr = sections(sections(0) * 2 + 3)
+            Clf.fontcolorStr = sections(titleCount * 2 + 3)
             FillAccordion(Nothing, sizes)
 
             UcLibBackgroundColor1.Init(m_kernel)
@@ -164,11 +164,11 @@ Public Class TabAccordion
             Dim objname As String = strchildnames(j)
             ' Requires m_titles to have at least as many entries as there are children.
             sectionLBox.Items.Add(objname + "  -  " + m_titles(j))
-            Dim m_obj As LMHypKernelWrp11.CLMObject
-            m_kernel.GetObjectFromName(objname, m_obj)
+            Dim sectionObject As LMHypKernelWrp11.CLMObject
+            m_kernel.GetObjectFromName(objname, sectionObject)
             ' The last child that is edit-visible wins. With none visible, -1 clears the
             ' selection.
-            If m_obj.IsEditVisible Then
+            If sectionObject.IsEditVisible Then
                 intChooseIndex = j
             End If
         Next
@@ -184,26 +184,26 @@ Public Class TabAccordion
         If Not m_blnInitDone Then Exit Sub
         m_kernel.UndoPropertyMarkBegin(False)
         m_kernel.PushUndoModifyObject(m_objwrp, False)
-        Dim tit As String = m_kernel.AddObjectNoDlgDim0("LMCanvas") 'add new in div object
-        Dim m_obj As LMHypKernelWrp11.CLMObject
-        m_kernel.GetObjectFromName(tit, m_obj)
-        If m_obj Is Nothing Then Exit Sub
-        m_objwrp.AddChild(tit)
+        Dim sectionName As String = m_kernel.AddObjectNoDlgDim0("LMCanvas") 'add new in div object
+        Dim sectionObject As LMHypKernelWrp11.CLMObject
+        m_kernel.GetObjectFromName(sectionName, sectionObject)
+        If sectionObject Is Nothing Then Exit Sub
+        m_objwrp.AddChild(sectionName)
 
         Dim txt As String = m_ResMan.GetString("RES_SECTION")
         txtTitle.Text = txt
-        sectionLBox.Items.Add(tit & "  -  " & txt)
+        sectionLBox.Items.Add(sectionName & "  -  " & txt)
 
         m_titles.Add(txt)
         Dim cv As LMCanvas.OBJCanvas = Nothing
-        cv = m_kernelmanage.GetManageObjectFromName(m_kernel, tit)
+        cv = m_kernelmanage.GetManageObjectFromName(m_kernel, sectionName)
         cv.m_Title = txt
         ' False because the undo entry was already pushed above.
         UpdateObject(False)
         refreshLbxSelectTab()
         m_kernel.RaiseEventObjectMoved(-1)
         ' New sections are locked. deleteBtn_Click unlocks one before deleting it.
-        m_obj.Lock = True
+        sectionObject.Lock = True
         m_kernel.SelectObjectByName(m_objwrp.objectname)
         m_kernel.UndoPropertyMarkEnd(False)
         m_objAccordion.ReGenerate()
@@ -220,10 +220,10 @@ Public Class TabAccordion
         m_titles.RemoveAt(i)
         txtTitle.Text = ""
         m_kernel.UnSelectAll()
-        Dim m_obj As LMHypKernelWrp11.CLMObject
-        m_kernel.GetObjectFromName(str, m_obj)
-        m_kernel.PushUndoModifyObject(m_obj, False)
-        m_obj.Lock = False
+        Dim sectionObject As LMHypKernelWrp11.CLMObject
+        m_kernel.GetObjectFromName(str, sectionObject)
+        m_kernel.PushUndoModifyObject(sectionObject, False)
+        sectionObject.Lock = False
         m_kernel.SelectObjectByName(m_objAccordion.getSelectedTabName)
         m_kernel.DeleteSelectObjets()
 
@@ -302,7 +302,7 @@ Public Class TabAccordion
         ReleaseDC(0, hdc)
         ' This replaces the size read from settings(0) with one derived from Clf.lfHeight. -11 at
         ' 96 dpi gives 8.25, stored as 8.
-        tSize = CStr(-((Clf.lfHeight * 72) / iPixelsPerInchY))
+        tSize = -((Clf.lfHeight * 72) / iPixelsPerInchY)
         FillCanvasTab()
     End Sub
     Private Sub SetAccordion()
@@ -310,7 +310,6 @@ Public Class TabAccordion
         Dim len As Integer = m_titles.Count
         Dim i As Integer
         Dim lf As New LOGFONT
-        Dim n As Integer = 0
         FillLogfontStruct(lf)
 
         If len > 0 Then
@@ -321,11 +320,11 @@ Public Class TabAccordion
             m_objwrp.GetChildsName(sections)
 
             'add titles
-            For i = 0 To sections.Length - 1 Step 1
+            For i = 0 To sections.Length - 1
                 m_objAccordion.m_code += m_titles(i) & vbCrLf
             Next
 
-            For i = 0 To sections.Length - 1 Step 1
+            For i = 0 To sections.Length - 1
                 m_objAccordion.m_code = m_objAccordion.m_code & "NULL" & vbCrLf
             Next
 
@@ -368,7 +367,7 @@ Public Class TabAccordion
         iPixelsPerInchY = GetDeviceCaps(hdc, LOGPIXELSY)
         ReleaseDC(0, hdc)
         ' Converts the height back to points: -(lfHeight*72/dpi).
-        tSize = CStr(-((Clf.lfHeight * 72) / iPixelsPerInchY))
+        tSize = -((Clf.lfHeight * 72) / iPixelsPerInchY)
         UpdateObject()
     End Sub
 
@@ -392,12 +391,12 @@ Public Class TabAccordion
         m_kernel.ReflectSizeChange(m_objwrp.objectname)
     End Sub
 
-    Private Sub activelibcol_SettingChanged() Handles activestartlibcol.SettingChanged
+    Private Sub activestartlibcol_SettingChanged() Handles activestartlibcol.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         UpdateObject()
     End Sub
 
-    Private Sub passivelibcol_SettingChanged() Handles passivestartlibcol.SettingChanged
+    Private Sub passivestartlibcol_SettingChanged() Handles passivestartlibcol.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         UpdateObject()
     End Sub
@@ -418,8 +417,8 @@ Public Class TabAccordion
         ' After RemoveAt, inserting at i-1 swaps the title with the one before it. This mirrors
         ' the child move so refreshLbxSelectTab still pairs names and titles.
         m_titles.Insert(i - 1, title)
-        Dim tit As String = m_objAccordion.getSelectedTabName()
-        m_kernel.ZorderUP(tit)
+        Dim sectionName As String = m_objAccordion.getSelectedTabName()
+        m_kernel.ZorderUP(sectionName)
         UpdateObject()
         m_kernel.UndoPropertyMarkEnd(False)
         refreshLbxSelectTab()
@@ -435,8 +434,8 @@ Public Class TabAccordion
         Dim title As String = m_titles(i)
         m_titles.RemoveAt(i)
         m_titles.Insert(i + 1, title)
-        Dim tit As String = m_objAccordion.getSelectedTabName()
-        m_kernel.ZorderDOWN(tit)
+        Dim sectionName As String = m_objAccordion.getSelectedTabName()
+        m_kernel.ZorderDOWN(sectionName)
         UpdateObject()
         m_kernel.UndoPropertyMarkEnd(False)
         refreshLbxSelectTab()
@@ -485,8 +484,8 @@ Public Class TabAccordion
         If e.KeyCode = Keys.Enter Then txtTitle_LostFocus(Nothing, Nothing)
         If e.KeyCode = Keys.Escape Then
             ' Escape restores the stored title and puts the caret at the end.
-            Dim titl As String = m_titles(m_objAccordion.getSelectedTabIndex())
-            txtTitle.Text = titl
+            Dim title As String = m_titles(m_objAccordion.getSelectedTabIndex())
+            txtTitle.Text = title
             txtTitle.SelectionStart = txtTitle.Text.Length
         End If
     End Sub
@@ -494,26 +493,26 @@ Public Class TabAccordion
     Private Sub txtTitle_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.GotFocus
         If Not m_blnInitDone Then Exit Sub
         ' Reloads the stored title on focus, discarding any text not yet committed.
-        Dim tit As String = m_titles(m_objAccordion.getSelectedTabIndex())
-        txtTitle.Text = tit
+        Dim title As String = m_titles(m_objAccordion.getSelectedTabIndex())
+        txtTitle.Text = title
     End Sub
 
     Private Sub txtTitle_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.LostFocus
         If Not m_blnInitDone Then Exit Sub
         Try
-            Dim tit As String = m_objAccordion.getSelectedTabName()
-            Dim titl As String = txtTitle.Text
+            Dim sectionName As String = m_objAccordion.getSelectedTabName()
+            Dim title As String = txtTitle.Text
             Dim i As Int32 = m_objAccordion.getSelectedTabIndex()
             ' Title list, list-box entry and canvas title are updated together, so they stay
             ' consistent.
-            m_titles(i) = titl
+            m_titles(i) = title
 
-            sectionLBox.Items(i) = tit & _
-                "  -  " & titl
+            sectionLBox.Items(i) = sectionName & _
+                "  -  " & title
 
             Dim cv As LMCanvas.OBJCanvas = Nothing
-            cv = m_kernelmanage.GetManageObjectFromName(m_kernel, tit)
-            cv.m_Title = titl
+            cv = m_kernelmanage.GetManageObjectFromName(m_kernel, sectionName)
+            cv.m_Title = title
             m_kernel.RaiseEventObjectMoved(-1)
             UpdateObject()
         Catch
@@ -528,9 +527,7 @@ Public Class TabAccordion
         Dim objname As String = m_objAccordion.getSelectedTabName()
         If objname = "" Then Return Nothing
 
-        Dim currentCanvas As KernelManageObject.CLMManageObject = Nothing
-        currentCanvas = m_kernelmanage.GetManageObjectFromName(m_kernel, objname)
-        Return currentCanvas
+        Return m_kernelmanage.GetManageObjectFromName(m_kernel, objname)
 
     End Function
     Private Sub FillCanvasTab()
@@ -558,7 +555,7 @@ Public Class TabAccordion
         End If
     End Sub
 
-    Private Sub UcLibBodyGradientColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
+    Private Sub UcLibBackgroundColor1_SettingChanged() Handles UcLibBackgroundColor1.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         Dim srcCanvas As LMCanvas.OBJCanvas = GetCurrentCanvas()
         If srcCanvas Is Nothing Then Exit Sub
@@ -572,7 +569,7 @@ Public Class TabAccordion
 
 
     End Sub
-    Private Sub UcLibBodyGradientColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
+    Private Sub UcLibBackgroundColor2_SettingChanged() Handles UcLibBackgroundColor2.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         Dim srcCanvas As LMCanvas.OBJCanvas = GetCurrentCanvas()
         If srcCanvas Is Nothing Then Exit Sub
