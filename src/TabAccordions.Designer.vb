@@ -10,7 +10,7 @@ Partial Class TabAccordions
         End If
         MyBase.Dispose(disposing)
     End Sub
-    Friend WithEvents TabSocial As System.Windows.Forms.TabPage
+    Friend WithEvents TabAccordionOptions As System.Windows.Forms.TabPage
 
     Friend WithEvents contentBtn As System.Windows.Forms.Button
     Friend WithEvents sectionCBox As System.Windows.Forms.ComboBox
@@ -64,7 +64,7 @@ Partial Class TabAccordions
         Me.ButOk = New System.Windows.Forms.Button
         Me.ButCancel = New System.Windows.Forms.Button
         Me.ImageUtilList = New System.Windows.Forms.ImageList(Me.components)
-        Me.TabSocial = New System.Windows.Forms.TabPage
+        Me.TabAccordionOptions = New System.Windows.Forms.TabPage
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
         Me.cboFontFace = New System.Windows.Forms.ComboBox
         Me.cboFontSize = New System.Windows.Forms.ComboBox
@@ -98,7 +98,7 @@ Partial Class TabAccordions
         Me.LmTabGeneral1 = New LMWebCreatorKernelRes11.LMTabGeneral
         Me.TabGeneral = New System.Windows.Forms.TabPage
         Me.Panel1.SuspendLayout()
-        Me.TabSocial.SuspendLayout()
+        Me.TabAccordionOptions.SuspendLayout()
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
         CType(Me.widthNUD, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -138,25 +138,25 @@ Partial Class TabAccordions
         Me.ImageUtilList.Images.SetKeyName(3, "")
         Me.ImageUtilList.Images.SetKeyName(4, "")
         '
-        'TabSocial
+        'TabAccordionOptions
         '
-        Me.TabSocial.Controls.Add(Me.GroupBox1)
-        Me.TabSocial.Controls.Add(Me.hoverlibcol)
-        Me.TabSocial.Controls.Add(Me.GroupBox3)
-        Me.TabSocial.Controls.Add(Me.GroupBox2)
-        Me.TabSocial.Controls.Add(Me.txtFilename)
-        Me.TabSocial.Controls.Add(Me.fontBut)
-        Me.TabSocial.Controls.Add(Me.Groupbox)
-        Me.TabSocial.Controls.Add(Me.passivelibcol)
-        Me.TabSocial.Controls.Add(Me.activelibcol)
-        Me.TabSocial.Controls.Add(Me.contentBtn)
-        Me.TabSocial.Controls.Add(Me.sectionCBox)
-        Me.TabSocial.Controls.Add(Me.renameBtn)
-        Me.TabSocial.Controls.Add(Me.addBtn)
-        Me.TabSocial.Controls.Add(Me.deleteBtn)
-        resources.ApplyResources(Me.TabSocial, "TabSocial")
-        Me.TabSocial.Name = "TabSocial"
-        Me.TabSocial.UseVisualStyleBackColor = True
+        Me.TabAccordionOptions.Controls.Add(Me.GroupBox1)
+        Me.TabAccordionOptions.Controls.Add(Me.hoverlibcol)
+        Me.TabAccordionOptions.Controls.Add(Me.GroupBox3)
+        Me.TabAccordionOptions.Controls.Add(Me.GroupBox2)
+        Me.TabAccordionOptions.Controls.Add(Me.txtFilename)
+        Me.TabAccordionOptions.Controls.Add(Me.fontBut)
+        Me.TabAccordionOptions.Controls.Add(Me.Groupbox)
+        Me.TabAccordionOptions.Controls.Add(Me.passivelibcol)
+        Me.TabAccordionOptions.Controls.Add(Me.activelibcol)
+        Me.TabAccordionOptions.Controls.Add(Me.contentBtn)
+        Me.TabAccordionOptions.Controls.Add(Me.sectionCBox)
+        Me.TabAccordionOptions.Controls.Add(Me.renameBtn)
+        Me.TabAccordionOptions.Controls.Add(Me.addBtn)
+        Me.TabAccordionOptions.Controls.Add(Me.deleteBtn)
+        resources.ApplyResources(Me.TabAccordionOptions, "TabAccordionOptions")
+        Me.TabAccordionOptions.Name = "TabAccordionOptions"
+        Me.TabAccordionOptions.UseVisualStyleBackColor = True
         '
         'GroupBox1
         '
@@ -388,7 +388,7 @@ Partial Class TabAccordions
         '
         'styleTab
         '
-        Me.styleTab.Controls.Add(Me.TabSocial)
+        Me.styleTab.Controls.Add(Me.TabAccordionOptions)
         Me.styleTab.Controls.Add(Me.TabGeneral)
         resources.ApplyResources(Me.styleTab, "styleTab")
         Me.styleTab.Name = "styleTab"
@@ -417,7 +417,7 @@ Partial Class TabAccordions
         Me.Name = "FormModifyAccordion"
         Me.ShowInTaskbar = False
         Me.Panel1.ResumeLayout(False)
-        Me.TabSocial.ResumeLayout(False)
+        Me.TabAccordionOptions.ResumeLayout(False)
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
         Me.GroupBox3.ResumeLayout(False)

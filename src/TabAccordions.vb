@@ -38,7 +38,7 @@ Public Class TabAccordions
         Dim Langs() As String = strLang.Split("-")
         lang = Langs(0)
         slang = Langs(1)
-        'Cet appel est requis par le Concepteur Windows Form.
+        ' This call is required by the Windows Form Designer.
         InitializeComponent()
         ' Must follow InitializeComponent, which creates the controls walked here and initialised
         ' below.
@@ -73,12 +73,12 @@ Public Class TabAccordions
     Private Sub ButOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOk.Click
         Dim nbelts As Integer = bellows.Count
         Dim i As Integer
-        Dim settings() As String
+        Dim pages() As String
         Dim lf As LOGFONT
         lf = New LOGFONT
-        Dim test As Integer = 0
+        Dim gradientFlag As Integer = 0
         If (gradRadOn.Checked) Then
-            test = 1
+            gradientFlag = 1
         End If
         ' Refreshes Clf.lfHeight from tSize before Clf is written out.
         FillLogfontStruct(lf)
@@ -94,17 +94,17 @@ Public Class TabAccordions
 
         Next
         For i = 0 To bellows.Count - 1
-            settings = bellows.GetValues(sectionCBox.Items(i))
-            m_objAccordion.m_code += settings(0) + vbNewLine
+            pages = bellows.GetValues(sectionCBox.Items(i))
+            m_objAccordion.m_code += pages(0) + vbNewLine
         Next
-        m_objAccordion.m_code += CType(heightNUD.Value, String) & vbNewLine
-        m_objAccordion.m_code += CType(widthNUD.Value, String) & vbNewLine
+        m_objAccordion.m_code += heightNUD.Value & vbNewLine
+        m_objAccordion.m_code += widthNUD.Value & vbNewLine
         m_objAccordion.m_code += Clf.fontcolorStr & vbNewLine
-        m_objAccordion.m_code += CType(tSize, String) & ","
+        m_objAccordion.m_code += tSize & ","
         m_objAccordion.m_code += passivelibcol.Couleur & ","
         m_objAccordion.m_code += activelibcol.Couleur & ","
         m_objAccordion.m_code += hoverlibcol.Couleur & ","
-        m_objAccordion.m_code += CType(test, String) & ","
+        m_objAccordion.m_code += gradientFlag & ","
         m_objAccordion.m_code += gradientlibcol.Couleur
         Close()
     End Sub
@@ -131,13 +131,13 @@ Public Class TabAccordions
         FillAccordionTab()
         m_blnInitDone = True
         If (m_objAccordion.m_code <> "") Then
-            Dim VecteurFreeText() As String = Split(m_objAccordion.m_code, vbCrLf)
+            Dim codeLines() As String = Split(m_objAccordion.m_code, vbCrLf)
             Dim i As Integer = 1
             Dim settings() As String
             Do
                 ' Searches upward from the last line, at most 100 lines, for the first line
                 ' holding a comma, which is the style line written last.
-                settings = Split(VecteurFreeText(VecteurFreeText.Length - i), ",")
+                settings = Split(codeLines(codeLines.Length - i), ",")
                 If (settings.Length > 1) Then
                     Exit Do
                 End If
@@ -148,9 +148,9 @@ Public Class TabAccordions
             If sectionCBox.Items.Count > 0 Then
                 sectionCBox.SelectedIndex = 0
             End If
-            heightNUD.Value = VecteurFreeText(VecteurFreeText(0) * 2 + 1)
-            widthNUD.Value = VecteurFreeText(VecteurFreeText(0) * 2 + 2)
-            Clf.fontcolorStr = VecteurFreeText(VecteurFreeText(0) * 2 + 3)
+            heightNUD.Value = codeLines(codeLines(0) * 2 + 1)
+            widthNUD.Value = codeLines(codeLines(0) * 2 + 2)
+            Clf.fontcolorStr = codeLines(codeLines(0) * 2 + 3)
             LoadFontLogStructure(New TabAccordions.LOGFONT, settings)
         End If
     End Sub
@@ -191,11 +191,11 @@ Public Class TabAccordions
         If (m_objAccordion.m_code <> "") Then
             Dim nbelts As Integer = 0
             Dim i As Integer
-            Dim vecteur() As String = Split(m_objAccordion.m_code, vbCrLf)
-            nbelts = vecteur(0)
+            Dim codeLines() As String = Split(m_objAccordion.m_code, vbCrLf)
+            nbelts = codeLines(0)
             For i = 1 To nbelts
-                sectionCBox.Items.Add(vecteur(i))
-                bellows.Add(vecteur(i), vecteur(i + nbelts))
+                sectionCBox.Items.Add(codeLines(i))
+                bellows.Add(codeLines(i), codeLines(i + nbelts))
             Next
 
         End If
@@ -231,7 +231,7 @@ Public Class TabAccordions
         End If
     End Function
 
-    Private Sub addBtn_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addBtn.Click
+    Private Sub addBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addBtn.Click
         Dim sectionName As String = ""
         ' InputBox returns "" on cancel or an empty entry, and then nothing is added.
         sectionName = InputBox("Choose a header name", "Section Name", "Section " & sectionCBox.Items.Count.ToString)
@@ -261,7 +261,7 @@ Public Class TabAccordions
         preview()
     End Sub
 
-    Private Sub renameBtn_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles renameBtn.Click
+    Private Sub renameBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles renameBtn.Click
         Dim sectionName As String = ""
         If sectionCBox.SelectedIndex >= 0 Then
             sectionName = InputBox("Choose a header name", "Section Name", "Section " & sectionCBox.Items.Count.ToString)
@@ -288,7 +288,7 @@ Public Class TabAccordions
 
     End Sub
 
-    Private Sub deleteBtn_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles deleteBtn.Click
+    Private Sub deleteBtn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles deleteBtn.Click
         If sectionCBox.Items.Count > 0 Then
             txtFilename.Text = ""
             ' The bellows entry goes first, while SelectedItem still names the section.
@@ -367,7 +367,7 @@ Public Class TabAccordions
         hdc = GetDC(0)
         ldpi = GetDeviceCaps(hdc, LOGPIXELSY)
         ReleaseDC(0, hdc)
-        tSize = CType(-(Clf.lfHeight * 72 / ldpi), String)
+        tSize = -(Clf.lfHeight * 72 / ldpi)
         ' "1" or "0" converts to True or False. A change raises gradRadOn_CheckedChanged, which
         ' also redraws.
         gradRadOn.Checked = settings(4)
@@ -388,12 +388,12 @@ Public Class TabAccordions
     Private Sub preview()
         Dim nbelts As Integer = bellows.Count
         Dim i As Integer
-        Dim settings() As String
+        Dim pages() As String
         Dim lf As LOGFONT
         lf = New LOGFONT
-        Dim test As Integer = 0
+        Dim gradientFlag As Integer = 0
         If (gradRadOn.Checked) Then
-            test = 1
+            gradientFlag = 1
         End If
         FillLogfontStruct(lf)
         m_objAccordion.m_code = nbelts.ToString & vbNewLine
@@ -402,36 +402,36 @@ Public Class TabAccordions
 
         Next
         For i = 0 To bellows.Count - 1
-            settings = bellows.GetValues(sectionCBox.Items(i))
-            settings(0) = settings(0).Trim
-            m_objAccordion.m_code += settings(0) + vbNewLine
+            pages = bellows.GetValues(sectionCBox.Items(i))
+            pages(0) = pages(0).Trim
+            m_objAccordion.m_code += pages(0) + vbNewLine
         Next
-        m_objAccordion.m_code += CType(heightNUD.Value, String) & vbNewLine
-        m_objAccordion.m_code += CType(widthNUD.Value, String) & vbNewLine
+        m_objAccordion.m_code += heightNUD.Value & vbNewLine
+        m_objAccordion.m_code += widthNUD.Value & vbNewLine
         m_objAccordion.m_code += Clf.fontcolorStr & vbNewLine
-        m_objAccordion.m_code += CType(tSize, String) & ","
+        m_objAccordion.m_code += tSize & ","
         m_objAccordion.m_code += passivelibcol.Couleur & ","
         m_objAccordion.m_code += activelibcol.Couleur & ","
         m_objAccordion.m_code += hoverlibcol.Couleur & ","
-        m_objAccordion.m_code += CType(test, String) & ","
+        m_objAccordion.m_code += gradientFlag & ","
         m_objAccordion.m_code += gradientlibcol.Couleur
         UpdatePreview()
 
     End Sub
-    Private Sub UcLibColorCombo1_SettingChanged() Handles passivelibcol.SettingChanged
+    Private Sub passivelibcol_SettingChanged() Handles passivelibcol.SettingChanged
         preview()
     End Sub
-    Private Sub UcLibColorCombo2_SettingChanged() Handles activelibcol.SettingChanged
+    Private Sub activelibcol_SettingChanged() Handles activelibcol.SettingChanged
         preview()
     End Sub
-    Private Sub UcLibColorCombo3_SettingChanged() Handles hoverlibcol.SettingChanged
+    Private Sub hoverlibcol_SettingChanged() Handles hoverlibcol.SettingChanged
         preview()
     End Sub
     Private Sub UCLibFontColor_SettingChanged() Handles UCLibFontColor.SettingChanged
         preview()
     End Sub
 
-    Private Sub UcLibColorCombo4_SettingChanged() Handles gradientlibcol.SettingChanged
+    Private Sub gradientlibcol_SettingChanged() Handles gradientlibcol.SettingChanged
         preview()
     End Sub
     Private Sub gradRadOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gradRadOn.CheckedChanged
@@ -451,7 +451,7 @@ Public Class TabAccordions
         ReleaseDC(0, hdc)
         ' Inverse of FillLogfontStruct. The result goes into a Long, so -11 at 96 dpi (8.25)
         ' becomes 8, the default set in New.
-        tSize = CType(-(Clf.lfHeight * 72 / ldpi), String)
+        tSize = -(Clf.lfHeight * 72 / ldpi)
         preview()
     End Sub
 
