@@ -14,7 +14,7 @@ Public Class AccordionPropertyClass
         m_Accordion = manobjet
     End Sub
 
-#Region "Propriétés"
+#Region "Properties"
 
     ''' <summary>
     ''' Shadowing with Browsable(False) hides the inherited setting from the property grid.
